@@ -1,0 +1,5 @@
+Namespace DistributionListBuilder
+Module modBulkPrivateListImport
+
+End Module
+End Namespace

@@ -1,0 +1,5 @@
+Namespace DistributionListBuilder
+Module modBulkPublicListImport
+
+End Module
+End Namespace
