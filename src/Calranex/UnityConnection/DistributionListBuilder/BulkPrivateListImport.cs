@@ -335,7 +335,7 @@ namespace Calranex.UnityConnection.DistributionListBuilder
 		/// <param name="strUserObjectId">The objectId of the owning user's subscruber account</param>
 		/// <param name="iListId">The list number we're processing</param>
 		/// <returns>ObjectID of the new list or an empty string on failure</returns>
-		private static string CreatePrivateList(string strUserObjectId, int iListId)
+		internal static string CreatePrivateList(string strUserObjectId, int iListId)
 		{
 			string returnValue = "";
 			// For example list 7 is created with the name "Personal List 7".

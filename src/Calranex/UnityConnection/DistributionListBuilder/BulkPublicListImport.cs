@@ -333,7 +333,7 @@ namespace Calranex.UnityConnection.DistributionListBuilder
                 }
                 //Alias specified for public list to update not found in selected grid list of public list aliases,
                 //now check for extension
-                foreach (UltraGridRow ugrGrid in Page3SelectUsers.Default.gridSubscribers.Rows) {
+                foreach (UltraGridRow ugrGrid in Page3SelectMultiplePublicLists.Default.gridLists.Rows) {
                     UltraGridRow row = ugrGrid;
                     // An empty extension can match a grid row whose DTMFAccessID cell is also
                     // empty.

@@ -4,8 +4,6 @@ using System.Drawing;
 using System.Diagnostics;
 using System.ComponentModel;
 using System.Windows.Forms;
-using CalranexUnityConnectionDBFunctionsLibrary;
-using CalranexUnityConnectionDBFunctionsLibrary.ExtensionMethods;
 using Calranex.Unity.Connection;
 using Calranex.UnityConnection.DistributionListBuilder;
 

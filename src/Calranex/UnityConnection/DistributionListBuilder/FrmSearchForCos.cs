@@ -5,8 +5,8 @@ using System.ComponentModel;
 using System.Windows.Forms;
 using System.Data;
 
-using CalranexUnityConnectionDBFunctionsLibrary;
 using Calranex.Unity.Connection;
+using Calranex.Utility;
 using Calranex.UnityConnection.DistributionListBuilder;
 
 

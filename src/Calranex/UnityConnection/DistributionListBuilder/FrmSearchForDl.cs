@@ -7,6 +7,7 @@ using Calranex.UnityConnection.DistributionListBuilder.My;
 using Infragistics.Win;
 using Infragistics.Win.UltraWinGrid;
 using Calranex.Unity.Connection;
+using Calranex.Utility;
 
 namespace Calranex.UnityConnection.DistributionListBuilder
 {

@@ -5,6 +5,7 @@ using System.Runtime.CompilerServices;
 using System.Windows.Forms;
 using Calranex.UnityConnection.DistributionListBuilder.My;
 using Infragistics.Win.UltraWinGrid;
+using Calranex.Utility;
 
 namespace Calranex.UnityConnection.DistributionListBuilder
 {

@@ -88,7 +88,11 @@ namespace Calranex.UnityConnection.DistributionListBuilder
 			{
 				try
 				{
-					Process.Start(helpFile);
+					// Mono hands no document to the desktop's opener, so on Unix the opener is started by name.
+					if (Environment.OSVersion.Platform == PlatformID.Unix)
+						Process.Start("xdg-open", "\"" + helpFile + "\"");
+					else
+						Process.Start(helpFile);
 				}
 				catch (System.IO.FileNotFoundException)
 				{

@@ -322,6 +322,7 @@ namespace Calranex.UnityConnection.DistributionListBuilder
             int colExtension = -1;
             int colName = -1;
             int totalRowCount = 0;
+            string strFailureLogFileName = "";
             _splashScreen.SplashLabelText = "0 rows...";
 
             if (!(File.Exists(strCsvPath))) {
@@ -381,6 +382,7 @@ namespace Calranex.UnityConnection.DistributionListBuilder
                     // block even if reading throws.
                     using (LoggingEx parsingErrorOutputLog = new LoggingEx(strCsvDirectoryPath)) {
                         parsingErrorOutputLog.StartLogging("PARSING_FAILURES", Path.GetFileName(strCsvPath), "CSV");
+                        strFailureLogFileName = parsingErrorOutputLog.CurrentLogFileName;
                         // The failure log begins with the CSV's own headers, prefixed by a reason
                         // column, so failed rows can be compared against the source.
                         parsingErrorOutputLog.Log("ERROR_REASON," + CsvReaderExtensions.GetHeaderString(csv));
@@ -435,7 +437,7 @@ namespace Calranex.UnityConnection.DistributionListBuilder
             // The summary only appears when at least one row failed. A fully matched file shows no
             // message.
             if (invalidRowCount > 0) {
-                MessageBox.Show("CSV parse complete. " + validRowCount.ToString() + " rows found with valid list information and " + invalidRowCount.ToString() + " rows with malformed data.  You can review the failure output log file here:" + Calranex.Utility.Logger.CurrentLogFileName);
+                MessageBox.Show("CSV parse complete. " + validRowCount.ToString() + " rows found with valid list information and " + invalidRowCount.ToString() + " rows with malformed data.  You can review the failure output log file here:" + strFailureLogFileName);
             }
         }
 

@@ -636,7 +636,9 @@ namespace Calranex.UnityConnection.DistributionListBuilder
             // The CSV is parsed on a worker task while the modal splash below blocks this thread;
             // the task's CloseSplash call is what ends ShowDialog and lets the grid be bound.
             // Every exit path of the task must reach CloseSplash, or the splash dialog never
-            // returns.
+            // returns. The splash exists before the task starts, as the task sets its text.
+            string strFailureLogFileName = "";
+            _splashScreen = new FrmSplashScreen();
             Task.Factory.StartNew(() =>
             {
                 using (CsvReader csv = new CsvReader(new StreamReader(strCsvPath), true))
@@ -668,6 +670,7 @@ namespace Calranex.UnityConnection.DistributionListBuilder
                     {
                         resultLog.StartLogging("PARSING_FAILURES", Path.GetFileName(
                             Page2ChooseList.Default.textCSVFilePath.Text), "CSV", false, null);
+                        strFailureLogFileName = resultLog.CurrentLogFileName;
                         // The first log line repeats the CSV header behind an ERROR_REASON column,
                         // so each failure line below is the reason followed by the original record
                         // and the log can be fixed and re-imported.
@@ -720,10 +723,6 @@ namespace Calranex.UnityConnection.DistributionListBuilder
                 CloseSplash();
             });
 
-            // The splash is created after the task is started, so a task that reaches CloseSplash
-            // before this line sees a null field and returns; keep the header check and parsing
-            // slow enough, or move creation ahead of StartNew, when changing this order.
-            _splashScreen = new FrmSplashScreen();
             _splashScreen.ShowDialog(this);
             // Bind only after the dialog returns, because the worker task fills DataSourceCSV row
             // by row and the grid must not read it while rows are still being added.
@@ -748,7 +747,7 @@ namespace Calranex.UnityConnection.DistributionListBuilder
             {
                 System.Windows.Forms.MessageBox.Show("CSV parse complete. " + iGoodRows + " good rows found with matching subscribers and " +
                     iBadRows + " rows that were malformed or did not correspond to any subscribers in the database.  You can review the failure output log file here:" +
-                    Logger.CurrentLogFileName);
+                    strFailureLogFileName);
             }
             if (iGoodRows > 0)
             {

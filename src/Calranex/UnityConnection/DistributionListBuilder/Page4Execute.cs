@@ -93,9 +93,11 @@ namespace Calranex.UnityConnection.DistributionListBuilder
         public void ButtonGo_Click(object sender, EventArgs e)
         {
             //redirect the output to the richtextbox as well
+            Logger.StopLogging();
             Logger.AttachRichTextEditControl(textProgress);
 
             textProgress.Clear();
+            GlobalItems.DumpApplicationInfoToLog();
             ProgressBar1.Minimum = 0;
             ProgressBar1.Value = 0;
             // The bar advances once for every grid row, selected or not, so Maximum is the full

@@ -1,0 +1,154 @@
+using System;
+using System.Collections.Generic;
+using System.Linq;
+using System.Reflection;
+using System.Threading;
+using System.Windows.Forms;
+
+[assembly: Xunit.CollectionBehavior(DisableTestParallelization = true)]
+
+namespace DistributionListBuilder.Tests
+{
+	/// <summary>
+	/// Runs test code on one UI thread for the whole run, as the program's forms live on one thread,
+	/// and answers message boxes and the search dialogs the way a person would
+	/// </summary>
+	internal static class Ui
+	{
+		private static readonly Control Marshal;
+		private static readonly object Sync = new object();
+		private static readonly List<string> MessageTexts = new List<string>();
+		private static readonly Queue<KeyValuePair<string, DialogResult>> Answers = new Queue<KeyValuePair<string, DialogResult>>();
+		private static readonly Dictionary<Type, Action<Form>> DialogHandlers = new Dictionary<Type, Action<Form>>();
+		private static readonly HashSet<Form> Handled = new HashSet<Form>();
+		private static readonly System.Threading.Timer Watcher;
+		private static readonly FieldInfo MessageTextField =
+			typeof(MessageBox).GetNestedType("MessageBoxForm", BindingFlags.NonPublic).GetField("msgbox_text", BindingFlags.NonPublic | BindingFlags.Instance);
+
+		static Ui()
+		{
+			Control marshal = null;
+			var ready = new ManualResetEvent(false);
+			var thread = new Thread(() =>
+			{
+				marshal = new Control();
+				marshal.CreateControl();
+				IntPtr unused = marshal.Handle;
+				ready.Set();
+				Application.Run();
+			}) { IsBackground = true, Name = "wizard UI" };
+			thread.SetApartmentState(ApartmentState.STA);
+			thread.Start();
+			ready.WaitOne();
+			Marshal = marshal;
+			Watcher = new System.Threading.Timer(_ => Watch(), null, 100, 100);
+		}
+
+		/// <summary>
+		/// Runs the code on the UI thread and waits for it
+		/// </summary>
+		public static void Run(Action pAction, int pTimeoutSeconds = 120)
+		{
+			Exception error = null;
+			IAsyncResult call = Marshal.BeginInvoke(new Action(() =>
+			{
+				try { pAction(); }
+				catch (Exception ex) { error = ex; }
+			}));
+			if (!call.AsyncWaitHandle.WaitOne(TimeSpan.FromSeconds(pTimeoutSeconds)))
+				throw new TimeoutException("The wizard did not finish within " + pTimeoutSeconds + " s");
+			Marshal.EndInvoke(call);
+			if (error != null)
+				throw new Exception("On the UI thread: " + error.Message, error);
+		}
+
+		/// <summary>
+		/// Waits, letting the UI thread handle its messages, until the condition holds on it
+		/// </summary>
+		public static void WaitUntil(Func<bool> pCondition, int pTimeoutSeconds = 20)
+		{
+			DateTime end = DateTime.Now.AddSeconds(pTimeoutSeconds);
+			while (!Get(pCondition))
+			{
+				if (DateTime.Now > end)
+					throw new TimeoutException("Timed out waiting on the wizard");
+				Thread.Sleep(50);
+			}
+		}
+
+		public static T Get<T>(Func<T> pFunc)
+		{
+			T result = default(T);
+			Run(() => result = pFunc());
+			return result;
+		}
+
+		/// <summary>
+		/// The next message box whose text holds pTextPart gets this answer; others get No, or OK
+		/// </summary>
+		public static void Answer(string pTextPart, DialogResult pResult)
+		{
+			lock (Sync) Answers.Enqueue(new KeyValuePair<string, DialogResult>(pTextPart, pResult));
+		}
+
+		/// <summary>
+		/// Each time a form of this type is shown, the handler runs on its thread
+		/// </summary>
+		public static void OnDialog<T>(Action<T> pHandler) where T : Form
+		{
+			lock (Sync) DialogHandlers[typeof(T)] = form => pHandler((T)form);
+		}
+
+		/// <summary>
+		/// The texts of the message boxes shown since the last call, and forgets them
+		/// </summary>
+		public static List<string> TakeMessages()
+		{
+			lock (Sync)
+			{
+				var texts = MessageTexts.ToList();
+				MessageTexts.Clear();
+				Answers.Clear();
+				return texts;
+			}
+		}
+
+		private static void Watch()
+		{
+			Form[] forms;
+			try
+			{
+				forms = Application.OpenForms.Cast<Form>().ToArray();
+			}
+			catch (InvalidOperationException)
+			{
+				return;
+			}
+			lock (Sync)
+			{
+				Handled.RemoveWhere(form => form.IsDisposed || !form.Visible);
+				foreach (Form form in forms.Where(f => !f.IsDisposed && f.Visible && !Handled.Contains(f)))
+				{
+					if (MessageTextField.DeclaringType.IsInstanceOfType(form))
+					{
+						string text = (string)MessageTextField.GetValue(form);
+						DialogResult result = DialogResult.No;
+						if (Answers.Count > 0 && text.Contains(Answers.Peek().Key))
+							result = Answers.Dequeue().Value;
+						MessageTexts.Add(text);
+						Handled.Add(form);
+						Form box = form;
+						box.BeginInvoke(new Action(() => box.DialogResult = result));
+					}
+					else if (DialogHandlers.ContainsKey(form.GetType()) && Form.ActiveForm == form)
+					{
+						Handled.Add(form);
+						Action<Form> handler = DialogHandlers[form.GetType()];
+						Form dialog = form;
+						dialog.BeginInvoke(new Action(() => handler(dialog)));
+					}
+				}
+			}
+		}
+	}
+}

@@ -1,0 +1,139 @@
+using System;
+using System.Data;
+using System.IO;
+using System.Linq;
+using System.Windows.Forms;
+using Calranex.UnityConnection.DistributionListBuilder;
+using Infragistics.Win.UltraWinGrid;
+using Xunit;
+
+namespace DistributionListBuilder.Tests
+{
+	/// <summary>
+	/// Steps a person takes through the wizard, and reads of the stand-in database
+	/// </summary>
+	internal static class Wizard
+	{
+		public static readonly string Host = Environment.GetEnvironmentVariable("DLB_DB_HOST") ?? "127.0.0.1";
+		public static readonly int Port = int.Parse(Environment.GetEnvironmentVariable("DLB_DB_PORT") ?? "54329");
+		public const string LoginName = "dlbadmin";
+		public const string Password = "dlbpass";
+		public static readonly string OpenedLog = Path.Combine(Path.GetTempPath(), "dlb-tests-opened.log");
+		private static readonly string Commands = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "..", "..", "stubs", "commands"));
+
+		static Wizard()
+		{
+			Environment.SetEnvironmentVariable("PATH", Commands + ":" + Environment.GetEnvironmentVariable("PATH"));
+			Environment.SetEnvironmentVariable("DLB_OPENED_LOG", OpenedLog);
+		}
+
+		public static void LogIn()
+		{
+			Ui.Run(() =>
+			{
+				if (GlobalItems.CurrentConnectionServer.CxnDbConnection == null)
+					Assert.True(GlobalItems.CurrentConnectionServer.LoginDatabase(Host, Port, LoginName, Password).Successful);
+			});
+		}
+
+		public static DataTable Query(string pSql, params object[] pParams)
+		{
+			DataTable table;
+			Assert.True(GlobalItems.CurrentConnectionServer.DatabaseFunctions.FillDataTableBlocking(pSql, out table, false, pParams).Successful, pSql);
+			return table;
+		}
+
+		public static string[] Column(string pSql, params object[] pParams)
+		{
+			return Query(pSql, pParams).Rows.Cast<DataRow>().Select(row => row[0].ToString()).OrderBy(x => x).ToArray();
+		}
+
+		/// <summary>
+		/// Shows page 1, picks the action and goes on to page 2
+		/// </summary>
+		public static Page2ChooseList Start(Func<Page1MainForm, RadioButton> pAction)
+		{
+			LogIn();
+			Ui.Run(() =>
+			{
+				foreach (Form page in new Form[] { Page2ChooseList.Default, Page3SelectUsers.Default, Page3SelectMultiplePublicLists.Default, Page4Execute.Default })
+					page.Hide();
+				Page1MainForm.Default.Show();
+			});
+			WaitActive(Page1MainForm.Default);
+			Ui.Run(() => pAction(Page1MainForm.Default).Checked = true);
+			Click(Page1MainForm.Default.buttonNext);
+			WaitActive(Page2ChooseList.Default);
+			return Page2ChooseList.Default;
+		}
+
+		/// <summary>
+		/// Presses the button as a person would and lets the wizard handle what follows
+		/// </summary>
+		public static void Click(Button pButton)
+		{
+			Ui.Run(() =>
+			{
+				Assert.True(pButton.Enabled && pButton.Visible, pButton.Name + " is not enabled");
+				pButton.PerformClick();
+			});
+			Ui.Run(Application.DoEvents);
+		}
+
+		public static void WaitActive(Form pForm)
+		{
+			Ui.WaitUntil(() => Form.ActiveForm == pForm && pForm.Visible);
+			Ui.Run(Application.DoEvents);
+		}
+
+		/// <summary>
+		/// Page 3 with the users of one source in its grid
+		/// </summary>
+		public static Page3SelectUsers AddUsers(string pSource, Action<Page3SelectUsers> pFill = null)
+		{
+			Page3SelectUsers page3 = Page3SelectUsers.Default;
+			Ui.Run(() => page3.comboSubscriberSelectionType.SelectedItem = pSource);
+			if (pFill != null)
+				Ui.Run(() => pFill(page3));
+			Click(page3.buttonAddUsersToGrid);
+			return page3;
+		}
+
+		public static string[] GridAliases(UltraGrid pGrid)
+		{
+			return Ui.Get(() => pGrid.Rows.Cast<UltraGridRow>().Select(row => row.Cells["alias"].Value.ToString()).OrderBy(x => x).ToArray());
+		}
+
+		/// <summary>
+		/// Ticks the rows whose alias is given, as a double-click on each would
+		/// </summary>
+		public static void Tick(UltraGrid pGrid, params string[] pAliases)
+		{
+			Ui.Run(() =>
+			{
+				foreach (UltraGridRow row in pGrid.Rows.Cast<UltraGridRow>().Where(r => pAliases.Contains(r.Cells["alias"].Value.ToString())))
+					row.Cells["selected"].Value = true;
+			});
+		}
+
+		/// <summary>
+		/// Goes from page 3 to page 4 and presses Go; returns the progress box's text
+		/// </summary>
+		public static string Go(FrmWizardPageBase pPage3)
+		{
+			Click(pPage3.buttonNext);
+			WaitActive(Page4Execute.Default);
+			Click(Page4Execute.Default.buttonGO);
+			return Ui.Get(() => Page4Execute.Default.textProgress.Text);
+		}
+
+		public static string NewCsv(string pName, params string[] pLines)
+		{
+			string folder = Path.Combine(Path.GetTempPath(), "dlb-tests-" + Guid.NewGuid().ToString("N").Substring(0, 8));
+			Directory.CreateDirectory(folder);
+			string path = Path.Combine(folder, pName);
+			File.WriteAllLines(path, pLines);
+			return path;
+		}
+	}
+}
