@@ -24,7 +24,6 @@ namespace DistributionListBuilder.Tests
 				return form;
 			});
 			Ui.TakeMessages();
-			Wizard.Click(login.buttonLogin);
 			return login;
 		}
 
@@ -32,7 +31,7 @@ namespace DistributionListBuilder.Tests
 		public void GoodLoginReadsTheServerAndOpensPageOne()
 		{
 			FrmRemoteLogin login = ShowLogin(Wizard.Password);
-			Wizard.WaitActive(Page1MainForm.Default);
+			Wizard.WaitActivated(Page1MainForm.Default, () => Wizard.Click(login.buttonLogin), false);
 			Assert.False(Ui.Get(() => login.Visible));
 			Assert.Equal(Wizard.Column("SELECT VersionString FROM vw_localvms").Single(), GlobalItems.CurrentConnectionServer.UnityVersionString);
 			Assert.Equal(Wizard.Column("SELECT ObjectId FROM vw_localvms").Single(), GlobalItems.CurrentConnectionServer.PrimaryLocationObjectId);
@@ -43,6 +42,7 @@ namespace DistributionListBuilder.Tests
 		public void WrongPasswordShowsTheErrorAndStays()
 		{
 			FrmRemoteLogin login = ShowLogin("not-the-password");
+			Wizard.Click(login.buttonLogin);
 			Assert.Contains(Ui.TakeMessages(), text => text.Contains("Unable to log in"));
 			Assert.True(Ui.Get(() => login.Visible));
 			Assert.False(Ui.Get(() => Page1MainForm.Default.Visible));

@@ -21,6 +21,7 @@ namespace DistributionListBuilder.Tests
 		private static readonly Queue<KeyValuePair<string, DialogResult>> Answers = new Queue<KeyValuePair<string, DialogResult>>();
 		private static readonly Dictionary<Type, Action<Form>> DialogHandlers = new Dictionary<Type, Action<Form>>();
 		private static readonly HashSet<Form> Handled = new HashSet<Form>();
+		private static readonly Dictionary<Form, int> SeenModal = new Dictionary<Form, int>();
 		private static readonly System.Threading.Timer Watcher;
 		private static readonly FieldInfo MessageTextField =
 			typeof(MessageBox).GetNestedType("MessageBoxForm", BindingFlags.NonPublic).GetField("msgbox_text", BindingFlags.NonPublic | BindingFlags.Instance);
@@ -65,13 +66,13 @@ namespace DistributionListBuilder.Tests
 		/// <summary>
 		/// Waits, letting the UI thread handle its messages, until the condition holds on it
 		/// </summary>
-		public static void WaitUntil(Func<bool> pCondition, int pTimeoutSeconds = 20)
+		public static void WaitUntil(Func<bool> pCondition, int pTimeoutSeconds = 20, string pWhat = "the wizard")
 		{
 			DateTime end = DateTime.Now.AddSeconds(pTimeoutSeconds);
 			while (!Get(pCondition))
 			{
 				if (DateTime.Now > end)
-					throw new TimeoutException("Timed out waiting on the wizard");
+					throw new TimeoutException("Timed out waiting on " + pWhat + "; active: " + Get(() => Form.ActiveForm?.Name));
 				Thread.Sleep(50);
 			}
 		}
@@ -140,12 +141,28 @@ namespace DistributionListBuilder.Tests
 						Form box = form;
 						box.BeginInvoke(new Action(() => box.DialogResult = result));
 					}
-					else if (DialogHandlers.ContainsKey(form.GetType()) && Form.ActiveForm == form)
+					else if (DialogHandlers.ContainsKey(form.GetType()) && form.Modal && Form.ActiveForm == form)
 					{
+						// The dialog is used once it is active and has had a moment to finish showing.
+						int seen;
+						SeenModal[form] = seen = SeenModal.TryGetValue(form, out seen) ? seen + 1 : 1;
+						if (seen < 3)
+							continue;
+						SeenModal.Remove(form);
 						Handled.Add(form);
 						Action<Form> handler = DialogHandlers[form.GetType()];
 						Form dialog = form;
-						dialog.BeginInvoke(new Action(() => handler(dialog)));
+						dialog.BeginInvoke(new Action(() =>
+						{
+							try { handler(dialog); }
+							finally
+							{
+								// A handler that could not finish still ends the dialog, so the test fails
+								// on what it finds instead of waiting.
+								if (dialog.Visible && dialog.DialogResult == DialogResult.None)
+									dialog.DialogResult = DialogResult.Abort;
+							}
+						}));
 					}
 				}
 			}

@@ -2,6 +2,7 @@ using System;
 using System.Data;
 using System.IO;
 using System.Linq;
+using System.Threading;
 using System.Windows.Forms;
 using Calranex.UnityConnection.DistributionListBuilder;
 using Infragistics.Win.UltraWinGrid;
@@ -20,6 +21,8 @@ namespace DistributionListBuilder.Tests
 		public const string Password = "dlbpass";
 		public static readonly string OpenedLog = Path.Combine(Path.GetTempPath(), "dlb-tests-opened.log");
 		private static readonly string Commands = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "..", "..", "stubs", "commands"));
+
+		private static readonly Form Elsewhere = Ui.Get(() => new Form { Text = "elsewhere", Name = "Elsewhere" });
 
 		static Wizard()
 		{
@@ -54,16 +57,20 @@ namespace DistributionListBuilder.Tests
 		public static Page2ChooseList Start(Func<Page1MainForm, RadioButton> pAction)
 		{
 			LogIn();
-			Ui.Run(() =>
+			// Another window is active first, as when a person comes back to page 1.
+			WaitActivated(Elsewhere, () =>
 			{
-				foreach (Form page in new Form[] { Page2ChooseList.Default, Page3SelectUsers.Default, Page3SelectMultiplePublicLists.Default, Page4Execute.Default })
+				foreach (Form page in new Form[] { Page1MainForm.Default, Page2ChooseList.Default, Page3SelectUsers.Default, Page3SelectMultiplePublicLists.Default, Page4Execute.Default })
 					page.Hide();
+				Elsewhere.Show();
+			});
+			WaitActivated(Page1MainForm.Default, () =>
+			{
+				Elsewhere.Hide();
 				Page1MainForm.Default.Show();
 			});
-			WaitActive(Page1MainForm.Default);
 			Ui.Run(() => pAction(Page1MainForm.Default).Checked = true);
-			Click(Page1MainForm.Default.buttonNext);
-			WaitActive(Page2ChooseList.Default);
+			ClickTo(Page1MainForm.Default.buttonNext, Page2ChooseList.Default);
 			return Page2ChooseList.Default;
 		}
 
@@ -80,9 +87,41 @@ namespace DistributionListBuilder.Tests
 			Ui.Run(Application.DoEvents);
 		}
 
-		public static void WaitActive(Form pForm)
+		/// <summary>
+		/// Presses the button and waits until the page it leads to is active
+		/// </summary>
+		public static void ClickTo(Button pButton, Form pNext)
 		{
-			Ui.WaitUntil(() => Form.ActiveForm == pForm && pForm.Visible);
+			WaitActivated(pNext, () => Click(pButton), false);
+		}
+
+		/// <summary>
+		/// Does the step and waits until the form has been activated by it
+		/// </summary>
+		public static void WaitActivated(Form pForm, Action pStep, bool pOnUiThread = true)
+		{
+			var activated = new ManualResetEvent(false);
+			EventHandler handler = (sender, e) => activated.Set();
+			Ui.Run(() => pForm.Activated += handler);
+			try
+			{
+				if (pOnUiThread)
+					Ui.Run(pStep);
+				else
+					pStep();
+				if (!activated.WaitOne(TimeSpan.FromSeconds(3)))
+				{
+					// The window manager left the window as it was: a person clicks elsewhere and back.
+					Ui.Run(() => { Elsewhere.Show(); Elsewhere.Activate(); });
+					Thread.Sleep(500);
+					Ui.Run(() => { Elsewhere.Hide(); pForm.Activate(); });
+				}
+				Ui.WaitUntil(() => activated.WaitOne(0), 20, pForm.Name + " to be activated");
+			}
+			finally
+			{
+				Ui.Run(() => pForm.Activated -= handler);
+			}
 			Ui.Run(Application.DoEvents);
 		}
 
@@ -99,9 +138,12 @@ namespace DistributionListBuilder.Tests
 			return page3;
 		}
 
+		/// <summary>
+		/// The aliases in the grid, sorted; call it on the UI thread
+		/// </summary>
 		public static string[] GridAliases(UltraGrid pGrid)
 		{
-			return Ui.Get(() => pGrid.Rows.Cast<UltraGridRow>().Select(row => row.Cells["alias"].Value.ToString()).OrderBy(x => x).ToArray());
+			return pGrid.Rows.Cast<UltraGridRow>().Select(row => row.Cells["alias"].Value.ToString()).OrderBy(x => x).ToArray();
 		}
 
 		/// <summary>
@@ -121,10 +163,18 @@ namespace DistributionListBuilder.Tests
 		/// </summary>
 		public static string Go(FrmWizardPageBase pPage3)
 		{
-			Click(pPage3.buttonNext);
-			WaitActive(Page4Execute.Default);
+			ClickTo(pPage3.buttonNext, Page4Execute.Default);
 			Click(Page4Execute.Default.buttonGO);
 			return Ui.Get(() => Page4Execute.Default.textProgress.Text);
+		}
+
+		/// <summary>
+		/// The log lines about one user: from the line naming it up to the next user's line
+		/// </summary>
+		public static string LinesOf(string pLog, string pUserLine)
+		{
+			var lines = pLog.Split('\n').SkipWhile(line => !line.Contains(pUserLine)).ToList();
+			return string.Join("\n", lines.Take(1).Concat(lines.Skip(1).TakeWhile(line => !line.Contains("**Alias="))));
 		}
 
 		public static string NewCsv(string pName, params string[] pLines)

@@ -177,6 +177,9 @@ namespace Calranex.UnityConnection.DistributionListBuilder
             DisplayName = "";
             ObjectId = "";
             CancelHit = true;
+            // A modal dialog that only hides leaves the other forms disabled under Mono, so it
+            // ends with a result as well.
+            DialogResult = DialogResult.Cancel;
             Hide();
 
         }
@@ -204,6 +207,7 @@ namespace Calranex.UnityConnection.DistributionListBuilder
             CancelHit = false;
             // Hide rather than Close keeps the instance and its properties alive, so the caller
             // can read DisplayName and ObjectId after the dialog returns.
+            DialogResult = DialogResult.OK;
             Hide();
 
 

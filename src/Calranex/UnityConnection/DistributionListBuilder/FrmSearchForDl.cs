@@ -238,6 +238,9 @@ namespace Calranex.UnityConnection.DistributionListBuilder
             CancelHit = true;
             // Hide is used instead of Close, so the instance and its result properties stay
             // readable by the caller, and the default instance is not cleared.
+            // A modal dialog that only hides leaves the other forms disabled under Mono, so it
+            // ends with a result as well.
+            DialogResult = DialogResult.Cancel;
             Hide();
         }
 
@@ -262,6 +265,7 @@ namespace Calranex.UnityConnection.DistributionListBuilder
             ObjectId = gridDLs.ActiveRow.Cells["ObjectId"].Value.ToString();
             DtmfAccessId = gridDLs.ActiveRow.Cells["DTMFAccessID"].Value.ToString();
             CancelHit = false;
+            DialogResult = DialogResult.OK;
             Hide();
         }
 

@@ -375,6 +375,9 @@ namespace Calranex.UnityConnection.DistributionListBuilder
             this.DisplayName = "";
             this.ObjectId = "";
             this.CancelHit = true;
+            // A modal dialog that only hides leaves the other forms disabled under Mono, so it
+            // ends with a result as well.
+            this.DialogResult = DialogResult.Cancel;
             this.Hide();
         }
 
@@ -393,6 +396,7 @@ namespace Calranex.UnityConnection.DistributionListBuilder
             this.DisplayName = this.gridPartition.ActiveRow.Cells["Name"].Value.ToString();
             this.ObjectId = this.gridPartition.ActiveRow.Cells["ObjectId"].Value.ToString();
             this.CancelHit = false;
+            this.DialogResult = DialogResult.OK;
             this.Hide();
         }
 

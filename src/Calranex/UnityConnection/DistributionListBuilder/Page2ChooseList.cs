@@ -116,13 +116,14 @@ namespace Calranex.UnityConnection.DistributionListBuilder
 
 		public void ButtonFindDl_Click(object sender, EventArgs e)
 		{
-			FrmSearchForDl.Default.ShowDialog();
-			if (FrmSearchForDl.Default.CancelHit)
+			FrmSearchForDl search = FrmSearchForDl.Default;
+			search.ShowDialog();
+			if (search.CancelHit)
 				return;
-			textDLDisplayName.Text = FrmSearchForDl.Default.DisplayName;
-			textDLAlias.Text = FrmSearchForDl.Default.Alias;
-			textDLExtension.Text = FrmSearchForDl.Default.DtmfAccessId;
-			textDLObjectId.Text = FrmSearchForDl.Default.ObjectId;
+			textDLDisplayName.Text = search.DisplayName;
+			textDLAlias.Text = search.Alias;
+			textDLExtension.Text = search.DtmfAccessId;
+			textDLObjectId.Text = search.ObjectId;
 			// Next is enabled only after a search that was not cancelled.
 			buttonNext.Enabled = true;
 		}
@@ -181,15 +182,16 @@ namespace Calranex.UnityConnection.DistributionListBuilder
 
 		public void ButtonFindSubscriber_Click(object sender, EventArgs e)
 		{
-			FrmSearchForSubscriber.Default.ShowDialog();
-			if (FrmSearchForSubscriber.Default.CancelHit)
+			FrmSearchForSubscriber search = FrmSearchForSubscriber.Default;
+			search.ShowDialog();
+			if (search.CancelHit)
 				return;
 			comboPrivateListID.Enabled = true;
-			textSubscriberAlias.Text = FrmSearchForSubscriber.Default.Alias;
-			textSubscriberDisplayName.Text = FrmSearchForSubscriber.Default.DisplayName;
-			textSubscriberExtension.Text = FrmSearchForSubscriber.Default.DtmfAccessId;
-			textSubscriberObjectID.Text = FrmSearchForSubscriber.Default.ObjectId;
-			textCallHandlerObjectID.Text = FrmSearchForSubscriber.Default.CallHandlerObjectId;
+			textSubscriberAlias.Text = search.Alias;
+			textSubscriberDisplayName.Text = search.DisplayName;
+			textSubscriberExtension.Text = search.DtmfAccessId;
+			textSubscriberObjectID.Text = search.ObjectId;
+			textCallHandlerObjectID.Text = search.CallHandlerObjectId;
 			buttonNext.Enabled = true;
 			buttonAddNewPrivateList.Enabled = true;
 			// This must run after textSubscriberObjectID is filled, because the query reads its
