@@ -22,6 +22,7 @@ namespace DistributionListBuilder.Tests
 		private static readonly Dictionary<Type, Action<Form>> DialogHandlers = new Dictionary<Type, Action<Form>>();
 		private static readonly HashSet<Form> Handled = new HashSet<Form>();
 		private static readonly Dictionary<Form, int> SeenModal = new Dictionary<Form, int>();
+		private static readonly Queue<string> FileAnswers = new Queue<string>();
 		private static readonly System.Threading.Timer Watcher;
 		private static readonly FieldInfo MessageTextField =
 			typeof(MessageBox).GetNestedType("MessageBoxForm", BindingFlags.NonPublic).GetField("msgbox_text", BindingFlags.NonPublic | BindingFlags.Instance);
@@ -48,7 +49,7 @@ namespace DistributionListBuilder.Tests
 		/// <summary>
 		/// Runs the code on the UI thread and waits for it
 		/// </summary>
-		public static void Run(Action pAction, int pTimeoutSeconds = 120)
+		public static void Run(Action pAction, int pTimeoutSeconds = 45)
 		{
 			Exception error = null;
 			IAsyncResult call = Marshal.BeginInvoke(new Action(() =>
@@ -93,6 +94,14 @@ namespace DistributionListBuilder.Tests
 		}
 
 		/// <summary>
+		/// The next open or save dialog gets this file name typed in and is confirmed
+		/// </summary>
+		public static void ChooseFile(string pPath)
+		{
+			lock (Sync) FileAnswers.Enqueue(pPath);
+		}
+
+		/// <summary>
 		/// Each time a form of this type is shown, the handler runs on its thread
 		/// </summary>
 		public static void OnDialog<T>(Action<T> pHandler) where T : Form
@@ -110,8 +119,22 @@ namespace DistributionListBuilder.Tests
 				var texts = MessageTexts.ToList();
 				MessageTexts.Clear();
 				Answers.Clear();
+				FileAnswers.Clear();
 				return texts;
 			}
+		}
+
+		/// <summary>
+		/// A dialog is used once the watcher has seen it a few times, so it has finished showing
+		/// </summary>
+		private static bool Settled(Form pForm)
+		{
+			int seen;
+			SeenModal[pForm] = seen = SeenModal.TryGetValue(pForm, out seen) ? seen + 1 : 1;
+			if (seen < 4)
+				return false;
+			SeenModal.Remove(pForm);
+			return true;
 		}
 
 		private static void Watch()
@@ -141,14 +164,25 @@ namespace DistributionListBuilder.Tests
 						Form box = form;
 						box.BeginInvoke(new Action(() => box.DialogResult = result));
 					}
+					else if (form.GetType().FullName == "System.Windows.Forms.CommonDialog+DialogForm" && FileAnswers.Count > 0)
+					{
+						if (!Settled(form))
+							continue;
+						// Mono's file dialog: its owner holds the file name box and the Open/Save button.
+						object dialog = form.GetType().GetField("owner", BindingFlags.NonPublic | BindingFlags.Instance).GetValue(form);
+						Func<string, object> part = name => typeof(FileDialog).GetField(name, BindingFlags.NonPublic | BindingFlags.Instance).GetValue(dialog);
+						string path = FileAnswers.Dequeue();
+						Handled.Add(form);
+						form.BeginInvoke(new Action(() =>
+						{
+							((ComboBox)part("fileNameComboBox")).Text = path;
+							((Button)part("openSaveButton")).PerformClick();
+						}));
+					}
 					else if (DialogHandlers.ContainsKey(form.GetType()) && form.Modal && Form.ActiveForm == form)
 					{
-						// The dialog is used once it is active and has had a moment to finish showing.
-						int seen;
-						SeenModal[form] = seen = SeenModal.TryGetValue(form, out seen) ? seen + 1 : 1;
-						if (seen < 3)
+						if (!Settled(form))
 							continue;
-						SeenModal.Remove(form);
 						Handled.Add(form);
 						Action<Form> handler = DialogHandlers[form.GetType()];
 						Form dialog = form;

@@ -126,6 +126,18 @@ namespace DistributionListBuilder.Tests
 		}
 
 		/// <summary>
+		/// Page 3's users page, reached through an action whose page 2 asks for a file to save to
+		/// </summary>
+		public static Page3SelectUsers OpenUsersPage(Func<Page1MainForm, RadioButton> pAction, string pExportFile = null)
+		{
+			Page2ChooseList page2 = Start(pAction);
+			Ui.ChooseFile(pExportFile ?? Path.Combine(Path.GetTempPath(), "dlb-tests-" + Guid.NewGuid().ToString("N") + ".csv"));
+			Click(page2.buttonChooseCSVFile);
+			ClickTo(page2.buttonNext, Page3SelectUsers.Default);
+			return Page3SelectUsers.Default;
+		}
+
+		/// <summary>
 		/// Page 3 with the users of one source in its grid
 		/// </summary>
 		public static Page3SelectUsers AddUsers(string pSource, Action<Page3SelectUsers> pFill = null)
