@@ -41,6 +41,7 @@ namespace DistributionListBuilder.Tests
 
 		public static DataTable Query(string pSql, params object[] pParams)
 		{
+			LogIn();
 			DataTable table;
 			Assert.True(GlobalItems.CurrentConnectionServer.DatabaseFunctions.FillDataTableBlocking(pSql, out table, false, pParams).Successful, pSql);
 			return table;
@@ -138,6 +139,17 @@ namespace DistributionListBuilder.Tests
 		}
 
 		/// <summary>
+		/// Page 3's lists page, once it has loaded its lists
+		/// </summary>
+		public static Page3SelectMultiplePublicLists OpenListsPage(Page2ChooseList pPage2)
+		{
+			Page3SelectMultiplePublicLists page3 = Page3SelectMultiplePublicLists.Default;
+			ClickTo(pPage2.buttonNext, page3);
+			Ui.WaitUntil(() => page3.lblUsersInGrid.Text.StartsWith("Lists in grid") && page3.buttonPrevious.Enabled, 20, "the lists to load");
+			return page3;
+		}
+
+		/// <summary>
 		/// Page 3 with the users of one source in its grid
 		/// </summary>
 		public static Page3SelectUsers AddUsers(string pSource, Action<Page3SelectUsers> pFill = null)
@@ -187,6 +199,14 @@ namespace DistributionListBuilder.Tests
 		{
 			var lines = pLog.Split('\n').SkipWhile(line => !line.Contains(pUserLine)).ToList();
 			return string.Join("\n", lines.Take(1).Concat(lines.Skip(1).TakeWhile(line => !line.Contains("**Alias="))));
+		}
+
+		/// <summary>
+		/// Waits until a stand-in in stubs/commands was asked to open the file
+		/// </summary>
+		public static void WaitOpened(string pProgram, string pPath)
+		{
+			Ui.WaitUntil(() => File.Exists(OpenedLog) && File.ReadAllLines(OpenedLog).Contains(pProgram + " " + pPath), 20, pProgram + " to open " + pPath);
 		}
 
 		public static string NewCsv(string pName, params string[] pLines)
