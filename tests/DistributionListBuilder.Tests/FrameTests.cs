@@ -39,7 +39,7 @@ namespace DistributionListBuilder.Tests
 			Page2ChooseList page2 = Page2ChooseList.Default;
 			var bounds = new Rectangle(40, 30, 820, 560);
 			Ui.Run(() => page2.Bounds = bounds);
-			Ui.ChooseFile(Path.Combine(Path.GetTempPath(), "dlb-frame.csv"));
+			Ui.ChooseFile(Path.Combine(Path.GetTempPath(), "dlb-frame-" + System.Guid.NewGuid().ToString("N") + ".csv"));
 			Wizard.Click(page2.buttonChooseCSVFile);
 			Wizard.ClickTo(page2.buttonNext, Page3SelectUsers.Default);
 			Assert.Equal(bounds, Ui.Get(() => Page3SelectUsers.Default.Bounds));

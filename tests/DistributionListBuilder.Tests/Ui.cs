@@ -23,6 +23,7 @@ namespace DistributionListBuilder.Tests
 		private static readonly HashSet<Form> Handled = new HashSet<Form>();
 		private static readonly Dictionary<Form, int> SeenModal = new Dictionary<Form, int>();
 		private static readonly Queue<string> FileAnswers = new Queue<string>();
+		private static readonly Dictionary<Form, string> FileTyped = new Dictionary<Form, string>();
 		private static readonly System.Threading.Timer Watcher;
 		private static readonly FieldInfo MessageTextField =
 			typeof(MessageBox).GetNestedType("MessageBoxForm", BindingFlags.NonPublic).GetField("msgbox_text", BindingFlags.NonPublic | BindingFlags.Instance);
@@ -120,6 +121,7 @@ namespace DistributionListBuilder.Tests
 				MessageTexts.Clear();
 				Answers.Clear();
 				FileAnswers.Clear();
+				FileTyped.Clear();
 				return texts;
 			}
 		}
@@ -127,11 +129,11 @@ namespace DistributionListBuilder.Tests
 		/// <summary>
 		/// A dialog is used once the watcher has seen it a few times, so it has finished showing
 		/// </summary>
-		private static bool Settled(Form pForm)
+		private static bool Settled(Form pForm, int pTicks = 4)
 		{
 			int seen;
 			SeenModal[pForm] = seen = SeenModal.TryGetValue(pForm, out seen) ? seen + 1 : 1;
-			if (seen < 4)
+			if (seen < pTicks)
 				return false;
 			SeenModal.Remove(pForm);
 			return true;
@@ -151,6 +153,8 @@ namespace DistributionListBuilder.Tests
 			lock (Sync)
 			{
 				Handled.RemoveWhere(form => form.IsDisposed || !form.Visible);
+				foreach (Form closed in FileTyped.Keys.Where(form => form.IsDisposed || !form.Visible).ToList())
+					FileTyped.Remove(closed);
 				foreach (Form form in forms.Where(f => !f.IsDisposed && f.Visible && !Handled.Contains(f)))
 				{
 					if (MessageTextField.DeclaringType.IsInstanceOfType(form))
@@ -164,15 +168,18 @@ namespace DistributionListBuilder.Tests
 						Form box = form;
 						box.BeginInvoke(new Action(() => box.DialogResult = result));
 					}
-					else if (form.GetType().FullName == "System.Windows.Forms.CommonDialog+DialogForm" && FileAnswers.Count > 0)
+					else if (form.GetType().FullName == "System.Windows.Forms.CommonDialog+DialogForm" && (FileAnswers.Count > 0 || FileTyped.ContainsKey(form)))
 					{
-						if (!Settled(form))
+						// The file dialog first lists its folder on a thread of its own; it is used after that.
+						if (!Settled(form, 20))
 							continue;
 						// Mono's file dialog: its owner holds the file name box and the Open/Save button.
+						// A dialog still busy showing may ignore the first try, so it is tried again.
 						object dialog = form.GetType().GetField("owner", BindingFlags.NonPublic | BindingFlags.Instance).GetValue(form);
 						Func<string, object> part = name => typeof(FileDialog).GetField(name, BindingFlags.NonPublic | BindingFlags.Instance).GetValue(dialog);
-						string path = FileAnswers.Dequeue();
-						Handled.Add(form);
+						string path;
+						if (!FileTyped.TryGetValue(form, out path))
+							FileTyped[form] = path = FileAnswers.Dequeue();
 						form.BeginInvoke(new Action(() =>
 						{
 							((ComboBox)part("fileNameComboBox")).Text = path;
