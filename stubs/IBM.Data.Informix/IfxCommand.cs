@@ -135,22 +135,11 @@ namespace IBM.Data.Informix
             }
         }
 
-        /// <summary>The statement text as sent to PostgreSQL (for logging and tests).</summary>
-        public string TranslatedCommandText => Translate(out _);
-
-        private string Translate(out int markerCount)
-        {
-            var text = _commandType == CommandType.StoredProcedure && !_commandText.TrimStart().StartsWith("execute", StringComparison.OrdinalIgnoreCase)
-                ? SqlTranslator.BuildProcedureCall(_commandText, _parameters.Items)
-                : _commandText;
-            return SqlTranslator.Translate(text, out markerCount);
-        }
-
         /// <summary>Builds the NpgsqlCommand: translated text, positional parameters, timeout.</summary>
         internal NpgsqlCommand BuildNpgsqlCommand()
         {
             if (_connection == null) throw new InvalidOperationException("The IfxCommand has no Connection.");
-            var text = Translate(out var markers);
+            var text = SqlTranslator.Translate(_commandText, out var markers);
             if (markers > _parameters.Count)
                 throw new IfxException("The statement has " + markers + " ? markers but only " + _parameters.Count +
                                        " parameters were given: " + _commandText);

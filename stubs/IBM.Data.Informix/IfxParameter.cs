@@ -7,7 +7,7 @@ using Npgsql;
 
 namespace IBM.Data.Informix
 {
-    public sealed class IfxParameter : DbParameter, ICloneable
+    public sealed class IfxParameter : DbParameter
     {
         private IfxType _ifxType = IfxType.VarChar;
         private bool _typeSet;
@@ -78,14 +78,6 @@ namespace IBM.Data.Informix
         }
 
         public override string ToString() => _name;
-
-        public IfxParameter Clone()
-        {
-            var p = (IfxParameter)MemberwiseClone();
-            return p;
-        }
-
-        object ICloneable.Clone() => Clone();
 
         /// <summary>The positional Npgsql parameter (no name) that carries this parameter's value.</summary>
         internal NpgsqlParameter ToNpgsql(int position)

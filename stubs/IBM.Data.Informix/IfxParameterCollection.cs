@@ -111,7 +111,6 @@ namespace IBM.Data.Informix
 
         public override object SyncRoot => _sync;
 
-        internal IReadOnlyList<IfxParameter> Items => _items;
 
         private static IfxParameter Cast(object value)
         {

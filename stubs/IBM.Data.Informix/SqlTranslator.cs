@@ -26,20 +26,6 @@ namespace IBM.Data.Informix
             return NumberMarkers(text, out markerCount);
         }
 
-        /// <summary>Builds a function call for CommandType.StoredProcedure: NAME(param => ?, ...).</summary>
-        internal static string BuildProcedureCall(string name, IReadOnlyList<IfxParameter> parameters)
-        {
-            var sb = new StringBuilder("SELECT ").Append(name.Trim()).Append('(');
-            for (var i = 0; i < parameters.Count; i++)
-            {
-                if (i > 0) sb.Append(", ");
-                var pname = parameters[i].ParameterName?.Trim().TrimStart('@', ':', '?');
-                if (!string.IsNullOrEmpty(pname)) sb.Append(pname).Append(" => ");
-                sb.Append('?');
-            }
-            return sb.Append(')').ToString();
-        }
-
         internal static string TranslateProcedureCall(string sql)
         {
             var m = ProcedureCall.Match(sql);
