@@ -66,8 +66,6 @@ namespace Calranex.Unity.Connection
 			var parameter = new IfxParameter(pName, pType);
 			if (pValue == null || (pNullWordIsNull && pValue == "NULL"))
 				parameter.Value = DBNull.Value;
-			else if (pType == IfxType.SmallInt)
-				parameter.Value = short.Parse(pValue);
 			else
 				parameter.Value = pValue;
 			_procParams.Add(parameter);
@@ -278,8 +276,7 @@ namespace Calranex.Unity.Connection
 		/// </summary>
 		public string GetPrimaryDtmfAccessId(string pObjectId)
 		{
-			return GetSingleValueFromQuery("SELECT DTMFAccessID FROM vw_GlobalUser WHERE ObjectId=? " +
-				"UNION SELECT DTMFAccessID FROM vw_Contact WHERE ObjectId=?", true, "", pObjectId, pObjectId);
+			return GetColumnOfUserOrContact("DTMFAccessID", pObjectId);
 		}
 
 		/// <summary>
@@ -287,8 +284,13 @@ namespace Calranex.Unity.Connection
 		/// </summary>
 		public string GetAliasOfObject(string pObjectId)
 		{
-			return GetSingleValueFromQuery("SELECT Alias FROM vw_GlobalUser WHERE ObjectId=? " +
-				"UNION SELECT Alias FROM vw_Contact WHERE ObjectId=?", true, "", pObjectId, pObjectId);
+			return GetColumnOfUserOrContact("Alias", pObjectId);
+		}
+
+		private string GetColumnOfUserOrContact(string pColumn, string pObjectId)
+		{
+			return GetSingleValueFromQuery("SELECT " + pColumn + " FROM vw_GlobalUser WHERE ObjectId=? " +
+				"UNION SELECT " + pColumn + " FROM vw_Contact WHERE ObjectId=?", true, "", pObjectId, pObjectId);
 		}
 
 		/// <summary>
