@@ -122,8 +122,10 @@ namespace DistributionListBuilder.Tests
 		public void PrivateListOfAUserGetsTheTickedUsers()
 		{
 			Page2ChooseList page2 = Wizard.Start(page1 => page1.radioAddUsersToPrivateDL);
+			string[] outside = null;
 			Ui.OnDialog<FrmSearchForSubscriber>(dialog =>
 			{
+				outside = Wizard.ControlsOutside(dialog);
 				dialog.comboSearchBy.SelectedItem = "Extension";
 				dialog.comboSearchAs.SelectedItem = "Is Exactly";
 				dialog.textSearchString.Text = "1008";
@@ -133,6 +135,7 @@ namespace DistributionListBuilder.Tests
 			});
 			Ui.TakeMessages();
 			Wizard.Click(page2.buttonFindSubscriber);
+			Assert.Empty(outside);
 			Assert.Equal("ktaylor", Ui.Get(() => page2.textSubscriberAlias.Text));
 			string ownerId = Wizard.Column("SELECT ObjectId FROM vw_globaluser WHERE Alias='ktaylor'").Single();
 			string[] before = Wizard.Column("SELECT NumericID FROM vw_personalgroup WHERE UserObjectID=?", ownerId);

@@ -27,17 +27,20 @@ namespace DistributionListBuilder.Tests
 		}
 
 		/// <summary>
-		/// Page 3's search button, answered in the search form as a person would
+		/// Page 3's search button, answered in the search form as a person would, who sees all of it
 		/// </summary>
 		private void Search<T>(Action<T> pSearch, Func<T, UltraGrid> pGrid, Func<T, Button> pOk) where T : Form
 		{
+			string[] outside = null;
 			Ui.OnDialog<T>(dialog =>
 			{
+				outside = Wizard.ControlsOutside(dialog);
 				pSearch(dialog);
 				pGrid(dialog).ActiveRow = pGrid(dialog).Rows[0];
 				pOk(dialog).PerformClick();
 			});
 			Wizard.Click(page3.buttonSelect);
+			Assert.Empty(outside);
 		}
 
 		[Fact]

@@ -171,6 +171,15 @@ namespace DistributionListBuilder.Tests
 		}
 
 		/// <summary>
+		/// The controls of the form (type and text) that a person can't see whole, as they lie partly outside it;
+		/// call it on the UI thread
+		/// </summary>
+		public static string[] ControlsOutside(Form pForm)
+		{
+			return pForm.Controls.Cast<Control>().Where(control => !pForm.ClientRectangle.Contains(control.Bounds)).Select(control => control.GetType().Name + " " + control.Text).ToArray();
+		}
+
+		/// <summary>
 		/// Ticks the rows whose alias is given, as a double-click on each would
 		/// </summary>
 		public static void Tick(UltraGrid pGrid, params string[] pAliases)
