@@ -491,7 +491,7 @@ Partial Class Page2_ChooseList
         '
         'SaveFileDialog1
         '
-        Me.SaveFileDialog1.CheckFileExists = True
+        Me.SaveFileDialog1.CheckFileExists = False
         Me.SaveFileDialog1.DefaultExt = "csv"
         Me.SaveFileDialog1.Filter = "All Files|*.*"
         Me.SaveFileDialog1.InitialDirectory = "c:\"

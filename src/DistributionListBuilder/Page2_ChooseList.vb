@@ -55,6 +55,7 @@ Partial Public Class Page2_ChooseList
                 ConnectionObject1 = New ConnectionObject(.Item("DisplayName").ToString, CInt(.Item("NumericID").ToString), .Item("OBjectID").ToString)
                 comboPrivateListID.Items.Add(ConnectionObject1)
             Loop
+            .Close()
         End With
         If comboPrivateListID.Items.Count = 0 Then
             MsgBox("No private lists found for this subscriber")
@@ -89,6 +90,7 @@ Partial Public Class Page2_ChooseList
                 ConnectionObject1 = New ConnectionObject(.Item("Name").ToString, -1, .Item("OBjectID").ToString)
                 comboNewDLPartition.Items.Add(ConnectionObject1)
             Loop
+            .Close()
         End With
         If comboNewDLPartition.Items.Count = 0 Then
             MsgBox("No partitions found on the server - this is an illegal configuration.")

@@ -103,6 +103,7 @@ Public Class Page3_SelectMultiplePublicLists
 
         ' An empty file exits here, before the grid is cleared, so earlier results stay on screen.
         If myTextFieldParser.EndOfData Then
+            myTextFieldParser.Close()
             MsgBox("Invalid CSV file format - check the help file for CSV file format details")
             Exit Sub
         End If
@@ -209,7 +210,7 @@ Public Class Page3_SelectMultiplePublicLists
                     Debugger.Break()
                 End If
 
-                Call DumpParsingErroLine(swErrors, aCSVFields, "Invalid line format")
+                Call DumpParsingErroLine(swErrors, New String() {myTextFieldParser.ErrorLine}, "Invalid line format")
             End Try
 
 
@@ -353,9 +354,9 @@ Public Class Page3_SelectMultiplePublicLists
 endit:
 
         Try
-            ' Close throws when no reader was opened (only an alias was given and its query
-            ' failed); the Catch swallows it so the function still returns its result.
-            sqlDataReader.Close()
+            ' No reader was opened when only an alias was given and its query failed, so Close
+            ' is skipped then and the command is still disposed.
+            If Not sqlDataReader Is Nothing Then sqlDataReader.Close()
             mySqlCommand.Dispose()
         Catch ex As Exception
             If bRunninginDebugger = True Then

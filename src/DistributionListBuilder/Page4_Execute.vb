@@ -167,8 +167,8 @@ Public Class Page4_Execute
             swExport = New IO.StreamWriter(New IO.FileStream(Page2_ChooseList.textCSVFilePath.Text, IO.FileMode.Create, IO.FileAccess.Write))
         Catch ex As IO.IOException
             Me.Cursor = Cursors.Default
-            ' Only Previous is re-enabled on this path; Go stays disabled from the start of the
-            ' method.
+            ' Go and Previous are both re-enabled on this path so the task can be run again.
+            buttonGO.Enabled = True
             buttonPrevious.Enabled = True
             MessageBox.Show(ex.Message, "IOException on file open in ExportPrivateListDataToCSVFile")
             Exit Sub
@@ -248,11 +248,11 @@ Public Class Page4_Execute
                             strMemberAlias = strFetchAliasOfObject(odrPrivateListMembers.Item("MemberContactObjectID").ToString())
                         End If
                         strTemp = strTemp & """" & strMemberType & ""","
-                        strTemp = strTemp & """" & strMemberAlias & ""","
-                        ' Each field is quoted and followed by a comma, so the line ends with a
-                        ' comma after MEMBER_EXTENSION. The field order must match the header
-                        ' written above.
-                        strTemp = strTemp & """" & strMemberExtension & ""","
+                        strTemp = strTemp & """" & strMemberAlias.Replace("""", """""") & ""","
+                        ' Each field is quoted and followed by a comma except MEMBER_EXTENSION,
+                        ' which ends the line. The field order must match the header written
+                        ' above.
+                        strTemp = strTemp & """" & strMemberExtension & """"
 
                         'write the line
                         Try
@@ -333,6 +333,7 @@ NextPhysicalUser:
             swExport = New IO.StreamWriter(New IO.FileStream(Page2_ChooseList.textCSVFilePath.Text, IO.FileMode.Create, IO.FileAccess.Write))
         Catch ex As IO.IOException
             Me.Cursor = Cursors.Default
+            buttonGO.Enabled = True
             buttonPrevious.Enabled = True
             MessageBox.Show(ex.Message, "IOException on file open in ExportPublicListDataToCSVFile:" & ex.Message)
             Exit Sub
@@ -390,11 +391,11 @@ NextPhysicalUser:
                     strTemp = strTemp & """" & strMemberType & ""","
                     ' Alias and DisplayName come from the member row itself, not from a lookup as
                     ' in the private export.
-                    strTemp = strTemp & """" & odrPublicListMembers.Item("Alias").ToString & ""","
+                    strTemp = strTemp & """" & odrPublicListMembers.Item("Alias").ToString.Replace("""", """""") & ""","
                     strTemp = strTemp & """" & strMemberExtension & ""","
                     ' The last field carries no trailing comma, and the seven fields follow the
                     ' header order.
-                    strTemp = strTemp & """" & odrPublicListMembers.Item("DisplayName").ToString & """"
+                    strTemp = strTemp & """" & odrPublicListMembers.Item("DisplayName").ToString.Replace("""", """""") & """"
 
                     'write the line
                     Try

@@ -119,6 +119,7 @@ Module modDBFunctions
                 GoTo EndFunction
             End Try
 
+            oReader.Read()
             If Len(strObjectIDColumnName) = 0 Then
                 strObjectIDReturn = oReader(0).ToString
             Else
@@ -128,7 +129,7 @@ Module modDBFunctions
 EndFunction:
         'Close the reader
         Try
-            oReader.Close()
+            If Not oReader Is Nothing Then oReader.Close()
             oReader = Nothing
             cmd.Dispose()
             cmd = Nothing

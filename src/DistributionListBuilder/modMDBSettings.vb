@@ -113,16 +113,18 @@ Module modMDBSettings
             Exit Function
         End Try
 
-        If oReader.HasRows Then
-            'fetch stored password
-            GetServerLoginInfo = True
-            oReader.Read()
-            strLoginName = oReader.Item("LoginName").ToString
-            strPassword = myTripleDES.Decrypt(CType(oReader.Item("PWHash"), Byte()))
-            lPort = CInt(oReader.Item("Port").ToString)
-        End If
-
-        oReader.Close()
+        Try
+            If oReader.HasRows Then
+                'fetch stored password
+                GetServerLoginInfo = True
+                oReader.Read()
+                strLoginName = oReader.Item("LoginName").ToString
+                strPassword = myTripleDES.Decrypt(CType(oReader.Item("PWHash"), Byte()))
+                lPort = CInt(oReader.Item("Port").ToString)
+            End If
+        Finally
+            oReader.Close()
+        End Try
 
     End Function
 
