@@ -78,7 +78,7 @@ namespace DistributionListBuilder.Tests
 			var expected = Wizard.Query("SELECT o.Alias, o.DTMFAccessID, g.NumericID, CASE WHEN m.MemberGlobalUserObjectID IS NULL THEN 'CONTACT' ELSE 'USER' END, " +
 				"COALESCE(u.Alias, c.Alias), COALESCE(u.DTMFAccessID, c.DTMFAccessID) FROM vw_personalgroupmember m JOIN vw_personalgroup g ON g.ObjectId=m.PersonalGroupObjectID " +
 				"JOIN vw_globaluser o ON o.ObjectId=g.UserObjectID LEFT JOIN vw_globaluser u ON u.ObjectId=m.MemberGlobalUserObjectID " +
-				"LEFT JOIN vw_contact c ON c.ObjectId=m.MemberContactObjectID WHERE o.Alias IN ('jsmith', 'pthomas')").Rows.Cast<DataRow>().Select(row => Quoted(row.ItemArray) + ",");
+				"LEFT JOIN vw_contact c ON c.ObjectId=m.MemberContactObjectID WHERE o.Alias IN ('jsmith', 'pthomas')").Rows.Cast<DataRow>().Select(row => Quoted(row.ItemArray));
 			string[] lines = File.ReadAllLines(file);
 			Assert.Equal("USER_ALIAS, USER_EXTENSION, PRIVATE_DL_NUMBER, MEMBER_TYPE, MEMBER_ALIAS, MEMBER_EXTENSION", lines[0]);
 			Assert.Equal(expected.OrderBy(x => x), lines.Skip(1).OrderBy(x => x));

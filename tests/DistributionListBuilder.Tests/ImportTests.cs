@@ -39,6 +39,13 @@ namespace DistributionListBuilder.Tests
 			Assert.Equal(new[] { "Invalid file format for CSV input.  Missing MEMBER_TYPE" }, Ui.TakeMessages());
 			Assert.Equal("", Ui.Get(() => page2.textCSVFilePath.Text));
 			Assert.False(Ui.Get(() => page2.buttonNext.Enabled));
+
+			// A header with a stray quote names every column, and page 3 loads no list from it.
+			csv = Wizard.NewCsv("lists.csv", "\"LIST_ALIAS,LIST_EXTENSION,LIST_NAME,MEMBER_TYPE,MEMBER_ALIAS,MEMBER_EXTENSION", "salesteam,9002,Sales Team,USER,jsmith,");
+			Ui.ChooseFile(csv);
+			Wizard.Click(page2.buttonChooseCSVFile);
+			Page3SelectMultiplePublicLists page3 = Wizard.OpenListsPage(page2);
+			Assert.Equal(0, Ui.Get(() => page3.gridLists.Rows.Count));
 		}
 
 		[Fact]
@@ -68,7 +75,7 @@ namespace DistributionListBuilder.Tests
 			Assert.Equal(new[] { "dnguyen", "jsmith" }, Wizard.Column("SELECT Alias FROM vw_distributionlistmember WHERE DistributionListObjectId=?", list["objectid"]));
 			Assert.Contains("pthomas", Wizard.Column("SELECT m.Alias FROM vw_distributionlistmember m JOIN vw_distributionlist l ON l.ObjectId=m.DistributionListObjectId WHERE l.Alias='salesteam'"));
 			Assert.Contains("Bad rows=2, good rows=4", progress);
-			Assert.Equal(new[] { "a list alias and/or list extension must be provided,,,Orphans,USER,jsmith", "could not find member by alias or extension," + alias + "," + extension + ",Night Desk,USER,nobody" },
+			Assert.Equal(new[] { "a list alias and/or list extension must be provided,,,Orphans,USER,jsmith,", "could not find member by alias or extension," + alias + "," + extension + ",Night Desk,USER,nobody," },
 				Failures(csv, "could not find member"));
 		}
 
@@ -95,8 +102,8 @@ namespace DistributionListBuilder.Tests
 			Assert.Equal("Personal List 5", list["displayname"]);
 			Assert.Equal(new[] { "jsmith", "mjones" }, Wizard.Column("SELECT u.Alias FROM vw_personalgroupmember m JOIN vw_globaluser u ON u.ObjectId=m.MemberGlobalUserObjectID WHERE m.PersonalGroupObjectID=?", list["objectid"]));
 			Assert.Equal(new[] { "5" }, Wizard.Column("SELECT NumericID FROM vw_personalgroup WHERE UserObjectID=?", owner));
-			Assert.Equal(new[] { "invalid private list ID given in CSV parsing,randerson,1009,0,USER,jsmith", "invalid private list ID given in CSV parsing,randerson,1009,101,USER,jsmith",
-				"no member found by alias and extension,,1007,1,USER,nobody" }, Failures(csv, "invalid private list ID"));
+			Assert.Equal(new[] { "invalid private list ID given in CSV parsing,randerson,1009,0,USER,jsmith,", "invalid private list ID given in CSV parsing,randerson,1009,101,USER,jsmith,",
+				"no member found by alias and extension,,1007,1,USER,nobody," }, Failures(csv, "invalid private list ID"));
 		}
 	}
 }

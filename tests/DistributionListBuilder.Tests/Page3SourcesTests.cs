@@ -77,7 +77,10 @@ namespace DistributionListBuilder.Tests
 			Assert.Equal(Wizard.Column("SELECT u.Alias FROM vw_subscriber u JOIN vw_mediaswitch s ON s.ObjectId=u.MediaSwitchObjectId WHERE s.DisplayName='Branch PhoneSystem'"), Grid());
 
 			Ui.Run(() => page3.comboSubscriberSelectionType.SelectedItem = "Users associated with this search partition");
-			Search<FrmSearchForPartition>(d => { d.comboSearchAs.SelectedItem = "Is Exactly"; d.textSearchString.Text = "Sales Partition"; d.buttonFind.PerformClick(); }, d => d.gridPartition, d => d.buttonOK);
+			Ui.TakeMessages();
+			// OK before a row is chosen asks for one.
+			Search<FrmSearchForPartition>(d => { d.comboSearchAs.SelectedItem = "Is Exactly"; d.textSearchString.Text = "Sales Partition"; d.buttonFind.PerformClick(); d.buttonOK.PerformClick(); }, d => d.gridPartition, d => d.buttonOK);
+			Assert.Equal(new[] { "You must select a class of service first" }, Ui.TakeMessages());
 			Wizard.Click(page3.buttonAddUsersToGrid);
 			Assert.Equal(Wizard.Column("SELECT u.Alias FROM vw_globaluser u JOIN vw_partition p ON p.ObjectId=u.PartitionObjectId WHERE p.Name='Sales Partition'"), Grid());
 
@@ -115,7 +118,7 @@ namespace DistributionListBuilder.Tests
 		[Fact]
 		public void CsvFileAddsKnownUsersAndWritesTheOthersToTheFailuresFile()
 		{
-			string csv = Wizard.NewCsv("users.csv", "ALIAS,EXTENSION", "JSmith,", ",1002", "nosuchuser,", "\"ktaylor\",1008");
+			string csv = Wizard.NewCsv("users.csv", "ALIAS,EXTENSION", "JSmith,", ",1002", "nosuchuser,", "\"ktaylor\",1008", "\"no, such\",");
 			Ui.Run(() => page3.comboSubscriberSelectionType.SelectedItem = "Users in this CSV file");
 			Ui.ChooseFile(csv);
 			Wizard.Click(page3.buttonSelect);
@@ -125,8 +128,9 @@ namespace DistributionListBuilder.Tests
 
 			Assert.Equal(new[] { "jsmith", "ktaylor", "mjones" }, Grid());
 			string failures = Directory.GetFiles(Path.GetDirectoryName(csv), "*PARSING_FAILURES*").Single();
-			Assert.Contains(Ui.TakeMessages(), text => text.Contains("3 good rows") && text.Contains("1 rows") && text.EndsWith(failures));
-			Assert.Equal(new[] { "ERROR_REASON,ALIAS,EXTENSION", "No match found for user by alias or extension,nosuchuser" }, File.ReadAllLines(failures));
+			Assert.Contains(Ui.TakeMessages(), text => text.Contains("3 good rows") && text.Contains("2 rows") && text.EndsWith(failures));
+			Assert.Equal(new[] { "ERROR_REASON,ALIAS,EXTENSION", "No match found for user by alias or extension,nosuchuser,",
+				"No match found for user by alias or extension,\"no, such\"," }, File.ReadAllLines(failures));
 		}
 
 		[Fact]

@@ -20,8 +20,8 @@ namespace Calranex.UnityConnection.DistributionListBuilder
 		//recordset values and requeries
 		private static string _bAddMemberToPrivateListStrLastProcessedUserAlias = "";
 		/// <summary>
-		/// The owner cache lives for the whole process, so a second import in the same run starts
-		/// from whatever owner and list the previous file ended on.
+		/// The owner cache is emptied at the start of each import, so an owner cached by an
+		/// earlier import is checked against the grid's selection again.
 		/// </summary>
 		private static string _bAddMemberToPrivateListStrLastProcessedUserExtension = "";
 		private static string _bAddMemberToPrivateListStrLastProcessedUserObjectId = "";
@@ -46,6 +46,12 @@ namespace Calranex.UnityConnection.DistributionListBuilder
 			int fieldMemberAlias = -1;
 			int fieldMemberExtension = -1;
 
+			_bAddMemberToPrivateListStrLastProcessedUserAlias = "";
+			_bAddMemberToPrivateListStrLastProcessedUserExtension = "";
+			_bAddMemberToPrivateListStrLastProcessedUserObjectId = "";
+			_bAddMemberToPrivateListStrLastProcessedPrivateListObjectId = "";
+			_bAddMemberToPrivateListILastprocessedPrivateListId = -1;
+
 			if (!File.Exists(Page2ChooseList.Default.textCSVFilePath.Text))
 			{
 				if (Debugger.IsAttached) { Debugger.Break(); }
@@ -53,99 +59,90 @@ namespace Calranex.UnityConnection.DistributionListBuilder
 				return;
 			}
 
-			using (CsvReader csv = new CsvReader(new StreamReader(Page2ChooseList.Default.textCSVFilePath.Text), true))
+			try
 			{
-				// Short rows read their missing fields as empty strings instead of throwing, so
-				// they fall into the empty-value checks below.
-				csv.MissingFieldAction = MissingFieldAction.ReplaceByEmpty;
-
-				//first, locate the correct field names we need
-				string[] headers = csv.GetFieldHeaders();
-				for (int i = 0; i < headers.Length; i++)
+				using (CsvReader csv = new CsvReader(new StreamReader(Page2ChooseList.Default.textCSVFilePath.Text), true))
 				{
-					// Header matching ignores case and column order; if a heading appears twice,
-					// the last column with that name wins.
-					switch (headers[i].ToUpper())
+					// Short rows read their missing fields as empty strings instead of throwing, so
+					// they fall into the empty-value checks below.
+					csv.MissingFieldAction = MissingFieldAction.ReplaceByEmpty;
+
+					//first, locate the correct field names we need
+					string[] headers = csv.GetFieldHeaders();
+					for (int i = 0; i < headers.Length; i++)
 					{
-						case "USER_ALIAS":
-							fieldUserAlias = i;
-							break;
-						case "USER_EXTENSION":
-							fieldUserExtension = i;
-							break;
-						case "PRIVATE_DL_NUMBER":
-							fieldPvtListId = i;
-							break;
-						case "MEMBER_TYPE":
-							fieldMemberType = i;
-							break;
-						case "MEMBER_ALIAS":
-							fieldMemberAlias = i;
-							break;
-						case "MEMBER_EXTENSION":
-							fieldMemberExtension = i;
-							break;
+						// Header matching ignores case and column order; if a heading appears twice,
+						// the last column with that name wins.
+						switch (headers[i].ToUpper())
+						{
+							case "USER_ALIAS":
+								fieldUserAlias = i;
+								break;
+							case "USER_EXTENSION":
+								fieldUserExtension = i;
+								break;
+							case "PRIVATE_DL_NUMBER":
+								fieldPvtListId = i;
+								break;
+							case "MEMBER_TYPE":
+								fieldMemberType = i;
+								break;
+							case "MEMBER_ALIAS":
+								fieldMemberAlias = i;
+								break;
+							case "MEMBER_EXTENSION":
+								fieldMemberExtension = i;
+								break;
+						}
+
 					}
 
-				}
-
-				// All six columns must be present even though a row may leave the alias or the
-				// extension blank.
-				if (fieldUserAlias < 0 | fieldUserExtension < 0 | fieldPvtListId < 0 | fieldMemberType < 0 | fieldMemberAlias < 0 | fieldMemberExtension < 0)
-				{
-					Logger.Log("(error) Invalid CSV format, missing one or more required column headings.  Check the help file for details.", true, true, false, false, true);
-					return;
-				}
-
-				// The failure file is written next to the source CSV, so that folder must be
-				// writable.
-				using (LoggingEx failWriter = new LoggingEx(Directory.GetParent(Page2ChooseList.Default.textCSVFilePath.Text).ToString()))
-				{
-					failWriter.StartLogging("PARSING_FAILURES", Path.GetFileName(Page2ChooseList.Default.textCSVFilePath.Text), "CSV");
-					// Each failure line is the reason followed by the original fields, so the file
-					// keeps the source columns shifted one to the right.
-					failWriter.Log("ERROR_REASON," + csv.GetHeaderString());
-
-					while (csv.ReadNextRecord())
+					// All six columns must be present even though a row may leave the alias or the
+					// extension blank.
+					if (fieldUserAlias < 0 | fieldUserExtension < 0 | fieldPvtListId < 0 | fieldMemberType < 0 | fieldMemberAlias < 0 | fieldMemberExtension < 0)
 					{
-						string strUserAlias = csv[fieldUserAlias].Trim();
-						string strUserExtension = csv[fieldUserExtension].Trim();
-						string strMemberType = csv[fieldMemberType].Trim();
-						string strMemberAlias = csv[fieldMemberAlias].Trim();
-						string strMemberExtension = csv[fieldMemberExtension].Trim();
-						string strPrivateListID = csv[fieldPvtListId].Trim();
-						// Either the alias or the extension alone is enough to find the owner;
-						// only a row with both empty is rejected here.
-						if (strUserAlias.Length == 0 && strUserExtension.Length == 0)
+						Logger.Log("(error) Invalid CSV format, missing one or more required column headings.  Check the help file for details.", true, true, false, false, true);
+						return;
+					}
+
+					// The failure file is written next to the source CSV, so that folder must be
+					// writable.
+					using (LoggingEx failWriter = new LoggingEx(Directory.GetParent(Page2ChooseList.Default.textCSVFilePath.Text).ToString()))
+					{
+						failWriter.StartLogging("PARSING_FAILURES", Path.GetFileName(Page2ChooseList.Default.textCSVFilePath.Text), "CSV");
+						// Each failure line is the reason followed by the original fields, so the file
+						// keeps the source columns shifted one to the right.
+						failWriter.Log("ERROR_REASON," + csv.GetHeaderString());
+
+						while (csv.ReadNextRecord())
 						{
-							Logger.Log("(warning) invalid line in CSV - a user alias and/or user extension must be provided:" + csv.GetCurrentRawData());
-							badRows += 1;
-							failWriter.Log("a user alias and/or user extension must be provided," + csv.GetCurrentRecord());
-						}
-						else if (strMemberType.Length == 0)
-						{
-							Logger.Log("(warning) invalid line in CSV - a member type must be provided:" + csv.GetCurrentRawData());
-							badRows += 1;
-							failWriter.Log("a member type must be provided," + csv.GetCurrentRecord());
-						}
-						else if (strPrivateListID.Length == 0)
-						{
-							Logger.Log("(warning) empty private list ID given in CSV parsing:" + csv.GetCurrentRawData());
-							badRows += 1;
-							failWriter.Log("empty private list ID given in CSV parsing," + csv.GetCurrentRecord());
-						}
-						else if (!strPrivateListID.IsValidExtension(1))
-						{
-							Logger.Log("(warning) invalid private list ID given in CSV parsing:" + csv.GetCurrentRawData());
-							badRows += 1;
-							failWriter.Log("invalid private list ID given in CSV parsing," + csv.GetCurrentRecord());
-						}
-						else
-						{
-							int iPrivateListID = int.Parse(strPrivateListID);
-							// Only list numbers 1 to 100 are accepted; for example 0 and 101 are
-							// logged and counted as bad rows.
-							if (iPrivateListID > 100 | iPrivateListID < 1)
+							string strUserAlias = csv[fieldUserAlias].Trim();
+							string strUserExtension = csv[fieldUserExtension].Trim();
+							string strMemberType = csv[fieldMemberType].Trim();
+							string strMemberAlias = csv[fieldMemberAlias].Trim();
+							string strMemberExtension = csv[fieldMemberExtension].Trim();
+							string strPrivateListID = csv[fieldPvtListId].Trim();
+							// Either the alias or the extension alone is enough to find the owner;
+							// only a row with both empty is rejected here.
+							if (strUserAlias.Length == 0 && strUserExtension.Length == 0)
+							{
+								Logger.Log("(warning) invalid line in CSV - a user alias and/or user extension must be provided:" + csv.GetCurrentRawData());
+								badRows += 1;
+								failWriter.Log("a user alias and/or user extension must be provided," + csv.GetCurrentRecord());
+							}
+							else if (strMemberType.Length == 0)
+							{
+								Logger.Log("(warning) invalid line in CSV - a member type must be provided:" + csv.GetCurrentRawData());
+								badRows += 1;
+								failWriter.Log("a member type must be provided," + csv.GetCurrentRecord());
+							}
+							else if (strPrivateListID.Length == 0)
+							{
+								Logger.Log("(warning) empty private list ID given in CSV parsing:" + csv.GetCurrentRawData());
+								badRows += 1;
+								failWriter.Log("empty private list ID given in CSV parsing," + csv.GetCurrentRecord());
+							}
+							else if (!strPrivateListID.IsValidExtension(1))
 							{
 								Logger.Log("(warning) invalid private list ID given in CSV parsing:" + csv.GetCurrentRawData());
 								badRows += 1;
@@ -153,26 +150,45 @@ namespace Calranex.UnityConnection.DistributionListBuilder
 							}
 							else
 							{
-								//do the actual user insert
-								if (AddMemberToPrivateList(strUserAlias, strUserExtension, iPrivateListID, strMemberType, strMemberAlias, strMemberExtension))
+								int iPrivateListID = int.Parse(strPrivateListID);
+								// Only list numbers 1 to 100 are accepted; for example 0 and 101 are
+								// logged and counted as bad rows.
+								if (iPrivateListID > 100 | iPrivateListID < 1)
 								{
-									goodRows += 1;
+									Logger.Log("(warning) invalid private list ID given in CSV parsing:" + csv.GetCurrentRawData());
+									badRows += 1;
+									failWriter.Log("invalid private list ID given in CSV parsing," + csv.GetCurrentRecord());
 								}
 								else
 								{
-									badRows += 1;
-									// Every false result gets this reason, including an owner who
-									// is not selected or a list that cannot be created.
-									failWriter.Log("no member found by alias and extension," + csv.GetCurrentRecord());
+									//do the actual user insert
+									if (AddMemberToPrivateList(strUserAlias, strUserExtension, iPrivateListID, strMemberType, strMemberAlias, strMemberExtension))
+									{
+										goodRows += 1;
+									}
+									else
+									{
+										badRows += 1;
+										// Every false result gets this reason, including an owner who
+										// is not selected or a list that cannot be created.
+										failWriter.Log("no member found by alias and extension," + csv.GetCurrentRecord());
+									}
+									// The progress bar only advances for rows that reach the add step,
+									// not for rows rejected above.
+									Page4Execute.Default.IncramentProgressBar();
 								}
-								// The progress bar only advances for rows that reach the add step,
-								// not for rows rejected above.
-								Page4Execute.Default.IncramentProgressBar();
 							}
 						}
+						failWriter.StopLogging();
 					}
-					failWriter.StopLogging();
 				}
+			}
+			catch (Exception ex)
+			{
+				// A file that can't be read or parsed ends the import here, with the reason in
+				// the log.
+				if (Debugger.IsAttached) { Debugger.Break(); }
+				Logger.Log("(error) in BulkImportPrivateListData on modBulkPrivateListImport:" + ex);
 			}
 
 			Logger.Log("Finished reading CSV file.  Good rows=" + goodRows + ", bad rows=" + badRows, true);
@@ -506,9 +522,9 @@ namespace Calranex.UnityConnection.DistributionListBuilder
 				if (strMemberAlias.Length == 0 && strMemberExtension.Length == 0)
 				{
 					if (Debugger.IsAttached) { Debugger.Break(); }
-					// The caller in this file can reach this with both values empty, and it shows
-					// a modal box for each such row, halting the import until it is closed.
-					MessageBox.Show("Empty alias and extension passed into AddSubscriberbyAliasOrExtension on Page3_SelectUsers");
+					// The caller in this file can reach this with both values empty; the row is
+					// logged and counted as bad, and the import goes on.
+					Logger.Log("Empty alias and extension passed into AddSubscriberbyAliasOrExtension on Page3_SelectUsers");
 					return false;
 				}
 

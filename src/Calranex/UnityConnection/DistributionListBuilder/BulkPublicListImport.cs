@@ -17,8 +17,7 @@ namespace Calranex.UnityConnection.DistributionListBuilder
     {
         /// <summary>
         /// Holds the last list resolved by AddMemberToPublicList, so consecutive rows for the same
-        /// list skip the grid lookup. These fields are static, so they keep their values across
-        /// calls to BulkImportPublicListData.
+        /// list skip the grid lookup. Each call to BulkImportPublicListData starts them empty.
         /// </summary>
         static string _addMemberToPublicListStrLastProcessedListAlias = "";
         static string _addMemberToPublicListStrLastProcessedListExtension = "";
@@ -34,6 +33,11 @@ namespace Calranex.UnityConnection.DistributionListBuilder
             int iColMemberTypeIndex = -1;
             int iColMemberAliasIndex = -1;
             int iColMemberExtensionIndex = -1;
+
+            // A list cached by an earlier import is checked against the grid's selection again.
+            _addMemberToPublicListStrLastProcessedListAlias = "";
+            _addMemberToPublicListStrLastProcessedListExtension = "";
+            _addMemberToPublicListStrLastprocessedListObjectId = "";
 
             try {
                 if (!System.IO.File.Exists(Page2ChooseList.Default.textCSVFilePath.Text)) {

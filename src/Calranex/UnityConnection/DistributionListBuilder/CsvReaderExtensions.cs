@@ -19,15 +19,18 @@ namespace Calranex.UnityConnection.DistributionListBuilder
 			int i;
 			for (i = 0; i < pCsvReader.FieldCount; i++)
 			{
-				// Fields are joined as they are, with no quoting, so a value containing a comma
-				// adds extra columns to the failure file.
-				strReturn += pCsvReader[i] + ",";
+				// A value holding a comma, a quote or a line break is quoted, with its quotes
+				// doubled, so it stays one column of the failure file.
+				string strField = pCsvReader[i];
+				if (strField.IndexOfAny(new[] { ',', '"', '\r', '\n' }) >= 0)
+					strField = "\"" + strField.Replace("\"", "\"\"") + "\"";
+				strReturn += strField + ",";
 			}
 			if (strReturn.Length > 0)
 			{
-				// Trims every trailing comma, so empty last fields disappear as well; for example
-				// "a,b,," becomes "a,b".
-				strReturn = strReturn.TrimEnd(',');
+				// Only the separator after the last field is removed, so empty last fields stay;
+				// for example "a,b,," keeps its four columns.
+				strReturn = strReturn.Substring(0, strReturn.Length - 1);
 			}
 
 			return strReturn;

@@ -73,7 +73,8 @@ namespace Calranex.UnityConnection.DistributionListBuilder
                     queryString = queryString + "'%" + textSearchString.Text.ToLower().Trim().QuerySafe() + "%'";
                     break;
                 case "IS EXACTLY":
-                    queryString = queryString + "'" + textSearchString.Text.ToLower().Trim().QuerySafe() + "'";
+                    // LIKE's wildcards are escaped, so an exact search matches only the name typed.
+                    queryString = queryString + "'" + textSearchString.Text.ToLower().Trim().QuerySafe().Replace("%", "\\%").Replace("_", "\\_") + "'";
                     break;
                 default:
                     if (Debugger.IsAttached) { Debugger.Break(); }

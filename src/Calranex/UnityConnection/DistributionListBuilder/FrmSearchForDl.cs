@@ -121,7 +121,8 @@ namespace Calranex.UnityConnection.DistributionListBuilder
                         strSql = strSql + "'%" + textSearchString.Text.ToLower().Trim().QuerySafe() + "%'";
                         break;
                     case "IS EXACTLY":
-                        strSql = strSql + "'" + textSearchString.Text.ToLower().Trim().QuerySafe() + "'";
+                        // LIKE's wildcards are escaped, so an exact search matches only the text typed.
+                        strSql = strSql + "'" + textSearchString.Text.ToLower().Trim().QuerySafe().Replace("%", "\\%").Replace("_", "\\_") + "'";
                         break;
                     default:
                         if (Debugger.IsAttached)

@@ -298,7 +298,7 @@ namespace Calranex.UnityConnection.DistributionListBuilder
                     break;
 
                 case "IS EXACTLY":
-                    sqlQuery = "SELECT Name, ObjectId FROM vw_partition WHERE fn_tolower(Name) LIKE " + "'" + this.textSearchString.Text.ToLower().Trim().QuerySafe() + "'";
+                    sqlQuery = "SELECT Name, ObjectId FROM vw_partition WHERE fn_tolower(Name) = " + "'" + this.textSearchString.Text.ToLower().Trim().QuerySafe() + "'";
                     break;
 
                 default:
@@ -388,7 +388,7 @@ namespace Calranex.UnityConnection.DistributionListBuilder
                 return;
             }
 
-            if (this.gridPartition.ActiveRow.Index < 0) {
+            if (this.gridPartition.ActiveRow == null || this.gridPartition.ActiveRow.Index < 0) {
                 MessageBox.Show("You must select a class of service first");
                 return;
             }

@@ -209,31 +209,30 @@ namespace Calranex.UnityConnection.DistributionListBuilder
 			GlobalItems.FinalExit(true);
 		}
 
-		private void DrawGradient(Color color1, Color color2, LinearGradientMode mode)
+		private void DrawGradient(Graphics g, Color color1, Color color2, LinearGradientMode mode)
 		{
 
-			LinearGradientBrush lBrush = default(LinearGradientBrush);
 			// Width - 94 leaves the logo's strip unpainted and must stay above zero; MinimumSize
 			// 660 keeps it so.
-			lBrush = new LinearGradientBrush(new RectangleF(0, 0, Width - 94, 53), color1, color2, mode);
-
-			Graphics g = CreateGraphics();
-			try
+			using (LinearGradientBrush lBrush = new LinearGradientBrush(new RectangleF(0, 0, Width - 94, 53), color1, color2, mode))
 			{
-				g.FillRectangle(lBrush, new RectangleF(0, 0, Width - 94, 52));
-				g.Dispose();
-			}
-			catch
-			{
-				if (Debugger.IsAttached)
-					Debugger.Break();
+				try
+				{
+					g.FillRectangle(lBrush, new RectangleF(0, 0, Width - 94, 52));
+				}
+				catch
+				{
+					if (Debugger.IsAttached)
+						Debugger.Break();
+				}
 			}
 
 		}
 
 		protected override void OnPaint(PaintEventArgs pe)
 		{
-			DrawGradient(Color.RoyalBlue, Color.White, LinearGradientMode.Horizontal);
+			base.OnPaint(pe);
+			DrawGradient(pe.Graphics, Color.RoyalBlue, Color.White, LinearGradientMode.Horizontal);
 		}
 
 		public void ButtonHelp_Click(object sender, System.EventArgs e)

@@ -154,13 +154,19 @@ namespace Calranex.UnityConnection.DistributionListBuilder
 
                     System.Threading.Tasks.Task.Factory.StartNew(() =>
                     {
-                        AddListsFromCsv(Page2ChooseList.Default.textCSVFilePath.Text);
+                        // A file that can't be read or parsed still lets the task close the splash.
+                        try {
+                            AddListsFromCsv(Page2ChooseList.Default.textCSVFilePath.Text);
+                        } catch (Exception ex) {
+                            Logger.Log("(error) in AddListsFromCsv on Page3_SelectMultiplePublicLists.cs:" + ex);
+                        }
                         CloseSplash();
                     });
                     ReloadData = false;
                     _splashScreen.ShowDialog(this);
                     gridLists.DataSource = DataSourceCSV;
                 }
+                _splashScreen.Dispose();
 
                 buttonPrevious.Enabled = true;
                 UpdateGridDisplay();
@@ -551,8 +557,8 @@ namespace Calranex.UnityConnection.DistributionListBuilder
                         return;
                     }
 
-                    //Then, match on fields that can change...
-                    if (row["alias"].ToString().Equals(strAlias, StringComparison.OrdinalIgnoreCase)) {
+                    //Then, match on fields that can change; an empty alias matches no other row
+                    if (strAlias.Length > 0 && row["alias"].ToString().Equals(strAlias, StringComparison.OrdinalIgnoreCase)) {
                         return;
                     }
                 }

@@ -25,7 +25,10 @@ namespace Calranex.UnityConnection.DistributionListBuilder
 			// The first page built becomes the shared instance that Default returns, until that
 			// form is closed.
 			if (_defaultInstance == null)
+			{
 				_defaultInstance = this;
+				FormClosed += DefaultInstance_FormClosed;
+			}
 		}
 
         private FrmSplashScreen _splashScreen;
@@ -37,10 +40,7 @@ namespace Calranex.UnityConnection.DistributionListBuilder
             get
             {
                 if (_defaultInstance == null)
-                {
                     _defaultInstance = new Page3SelectUsers();
-                    _defaultInstance.FormClosed += DefaultInstance_FormClosed;
-                }
 
                 return _defaultInstance;
             }
@@ -641,89 +641,99 @@ namespace Calranex.UnityConnection.DistributionListBuilder
             _splashScreen = new FrmSplashScreen();
             Task.Factory.StartNew(() =>
             {
-                using (CsvReader csv = new CsvReader(new StreamReader(strCsvPath), true))
+                try
                 {
-                    csv.MissingFieldAction = MissingFieldAction.ReplaceByEmpty;
-                    string[] headers = csv.GetFieldHeaders();
-                    for (int i = 0; i < headers.Length; i++)
+                    using (CsvReader csv = new CsvReader(new StreamReader(strCsvPath), true))
                     {
-                        //capture the locations of the alias and extension columns from the CSV header row
-                        if (headers[i].Equals(strAliasColumnTitle, System.StringComparison.InvariantCultureIgnoreCase))
-                            iAliasColumn = i;
-                        if (headers[i].Equals(strExtensionColumnTitle, StringComparison.InvariantCultureIgnoreCase))
-                            iExtensionColumn = i;
-                    }
-                    // Both columns must be missing to reject the file; a file with only an alias
-                    // column or only an extension column still parses, and the missing value is
-                    // passed as an empty string.
-                    if (iExtensionColumn < 0 & iAliasColumn < 0)
-                    {
-                        System.Windows.Forms.MessageBox.Show("No alias or extension columns found in CSV - invalid file format");
-                        CloseSplash();
-                        return;
-                    }
-
-                    // The failure log is written next to the CSV being read, but its file name
-                    // comes from the page 2 CSV path, not from strCsvPath, so both paths matter
-                    // when a CSV is chosen on this page.
-                    using (LoggingEx resultLog = new LoggingEx(Directory.GetParent(strCsvPath).ToString()))
-                    {
-                        resultLog.StartLogging("PARSING_FAILURES", Path.GetFileName(
-                            Page2ChooseList.Default.textCSVFilePath.Text), "CSV", false, null);
-                        strFailureLogFileName = resultLog.CurrentLogFileName;
-                        // The first log line repeats the CSV header behind an ERROR_REASON column,
-                        // so each failure line below is the reason followed by the original record
-                        // and the log can be fixed and re-imported.
-                        resultLog.Log("ERROR_REASON," + csv.GetHeaderString(), false, false, false);
-
-                        while (csv.ReadNextRecord())
+                        csv.MissingFieldAction = MissingFieldAction.ReplaceByEmpty;
+                        string[] headers = csv.GetFieldHeaders();
+                        for (int i = 0; i < headers.Length; i++)
                         {
-                            string strAlias = "";
-                            string strExtension = "";
+                            //capture the locations of the alias and extension columns from the CSV header row
+                            if (headers[i].Equals(strAliasColumnTitle, System.StringComparison.InvariantCultureIgnoreCase))
+                                iAliasColumn = i;
+                            if (headers[i].Equals(strExtensionColumnTitle, StringComparison.InvariantCultureIgnoreCase))
+                                iExtensionColumn = i;
+                        }
+                        // Both columns must be missing to reject the file; a file with only an alias
+                        // column or only an extension column still parses, and the missing value is
+                        // passed as an empty string.
+                        if (iExtensionColumn < 0 & iAliasColumn < 0)
+                        {
+                            System.Windows.Forms.MessageBox.Show("No alias or extension columns found in CSV - invalid file format");
+                            CloseSplash();
+                            return;
+                        }
 
-                            if (iAliasColumn > -1)
-                                strAlias = csv[iAliasColumn];
-                            if (iExtensionColumn > -1)
-                                strExtension = csv[iExtensionColumn];
+                        // The failure log is written next to the CSV being read, but its file name
+                        // comes from the page 2 CSV path, not from strCsvPath, so both paths matter
+                        // when a CSV is chosen on this page.
+                        using (LoggingEx resultLog = new LoggingEx(Directory.GetParent(strCsvPath).ToString()))
+                        {
+                            resultLog.StartLogging("PARSING_FAILURES", Path.GetFileName(
+                                Page2ChooseList.Default.textCSVFilePath.Text), "CSV", false, null);
+                            strFailureLogFileName = resultLog.CurrentLogFileName;
+                            // The first log line repeats the CSV header behind an ERROR_REASON column,
+                            // so each failure line below is the reason followed by the original record
+                            // and the log can be fixed and re-imported.
+                            resultLog.Log("ERROR_REASON," + csv.GetHeaderString(), false, false, false);
 
-                            int iMatches;
-                            if (!AddSubscriberByAliasOrExtension(strAlias, strExtension, out iMatches))
+                            while (csv.ReadNextRecord())
                             {
-                                iBadRows++;
+                                string strAlias = "";
+                                string strExtension = "";
 
-                                // A failed lookup with zero matches means no user was found; any
-                                // other count means the alias or extension matched several users,
-                                // and the row is rejected rather than guessed.
-                                if (iMatches == 0)
+                                if (iAliasColumn > -1)
+                                    strAlias = csv[iAliasColumn];
+                                if (iExtensionColumn > -1)
+                                    strExtension = csv[iExtensionColumn];
+
+                                int iMatches;
+                                if (!AddSubscriberByAliasOrExtension(strAlias, strExtension, out iMatches))
                                 {
-                                    Logger.Log("No match found for user by alias or extension:" + csv, true, true, false);
-                                    resultLog.Log("No match found for user by alias or extension," + csv.GetCurrentRecord(), false, false, false);
+                                    iBadRows++;
+
+                                    // A failed lookup with zero matches means no user was found; any
+                                    // other count means the alias or extension matched several users,
+                                    // and the row is rejected rather than guessed.
+                                    if (iMatches == 0)
+                                    {
+                                        Logger.Log("No match found for user by alias or extension:" + csv.GetCurrentRawData(), true, true, false);
+                                        resultLog.Log("No match found for user by alias or extension," + csv.GetCurrentRecord(), false, false, false);
+                                    }
+                                    else
+                                    {
+                                        Logger.Log("More than one match found for user by alias or extension:" + csv.GetCurrentRawData(), true, true, false);
+                                        resultLog.Log("More than one match found for user by alias or extension," + csv.GetCurrentRecord(), false, false, false);
+                                    }
                                 }
                                 else
                                 {
-                                    Logger.Log("More than one match found for user by alias or extension:" + csv, true, true, false);
-                                    resultLog.Log("More than one match found for user by alias or extension," + csv.GetCurrentRecord(), false, false, false);
+                                    iGoodRows++;
                                 }
-                            }
-                            else
-                            {
-                                iGoodRows++;
+
+                                // This runs on the worker thread and sets a label on the splash form
+                                // directly; the text is "good plus bad of total lines", e.g. "40 of
+                                // 121 rows" for a 120-record file, since GetFileLineCount counts the
+                                // header line too.
+                                _splashScreen.SplashLabelText = string.Format("{0} of {1} rows", iGoodRows + iBadRows, iTotalRows);
                             }
 
-                            // This runs on the worker thread and sets a label on the splash form
-                            // directly; the text is "good plus bad of total lines", e.g. "40 of
-                            // 121 rows" for a 120-record file, since GetFileLineCount counts the
-                            // header line too.
-                            _splashScreen.SplashLabelText = string.Format("{0} of {1} rows", iGoodRows + iBadRows, iTotalRows);
+                            resultLog.StopLogging();
                         }
-
-                        resultLog.StopLogging();
                     }
+                }
+                catch (Exception ex)
+                {
+                    // A file that can't be read or parsed ends the task here, so it still closes
+                    // the splash below.
+                    Logger.Log("(error) in AddUsersFromCsv on Page3_SelectUsers:" + ex);
                 }
                 CloseSplash();
             });
 
             _splashScreen.ShowDialog(this);
+            _splashScreen.Dispose();
             // Bind only after the dialog returns, because the worker task fills DataSourceCSV row
             // by row and the grid must not read it while rows are still being added.
             gridSubscribers.DataSource = DataSourceCSV;

@@ -216,6 +216,7 @@ namespace Calranex.UnityConnection.DistributionListBuilder
             // everything below runs only after the selected operation has finished. The task is
             // started before the dialog is shown so the work can run while the dialog is open.
             _splashScreen.ShowDialog(this);
+            _splashScreen.Dispose();
             buttonPrevious.Enabled = true;
             Cursor = Cursors.Default;
             buttonGO.Enabled = true;
@@ -288,117 +289,129 @@ namespace Calranex.UnityConnection.DistributionListBuilder
                 return;
             }
 
-            //*) add header row
-            sw.WriteLine("USER_ALIAS, USER_EXTENSION, PRIVATE_DL_NUMBER, MEMBER_TYPE, MEMBER_ALIAS, MEMBER_EXTENSION");
-
-            var conn = GlobalItems.CurrentConnectionServer.DatabaseFunctions;
-            //process all the users in the grid
-            foreach (UltraGridRow userRow in Page3SelectUsers.Default.gridSubscribers.Rows)
+            try
             {
-                //skip unselected users
-                if (userRow.Cells["selected"].Value.Equals(true))
+                //*) add header row
+                sw.WriteLine("USER_ALIAS, USER_EXTENSION, PRIVATE_DL_NUMBER, MEMBER_TYPE, MEMBER_ALIAS, MEMBER_EXTENSION");
+
+                var conn = GlobalItems.CurrentConnectionServer.DatabaseFunctions;
+                //process all the users in the grid
+                foreach (UltraGridRow userRow in Page3SelectUsers.Default.gridSubscribers.Rows)
                 {
-                    Logger.Log("User alias=" + userRow.Cells["Alias"].Value);
-                    var strAliasThisUser = userRow.Cells["Alias"].Value.ToString();
-                    var strExtensionThisUser = userRow.Cells["DTMFAccessID"].Value.ToString();
-
-                    var dtThisUserPersonalLists = new DataTable();
-                    var cmd = "SELECT * from vw_PersonalGroup where UserObjectID=?";
-                    var varFetchStatus = conn.FillDataTableBlocking(cmd, out dtThisUserPersonalLists, false, userRow.Cells["ObjectId"].Value);
-
-                    // A failed fetch, a null table and an empty table are all logged the same way,
-                    // as a user with no private lists.
-                    if (!varFetchStatus.Successful || dtThisUserPersonalLists == null || dtThisUserPersonalLists.Rows.Count == 0)
+                    //skip unselected users
+                    if (userRow.Cells["selected"].Value.Equals(true))
                     {
-                        Logger.Log("    User has no private lists defined");
-                    }
-                    else
-                    {
-                        //process all the private lists for this user
-                        foreach (DataRow rowPrivateList in dtThisUserPersonalLists.Rows)
+                        Logger.Log("User alias=" + userRow.Cells["Alias"].Value);
+                        var strAliasThisUser = userRow.Cells["Alias"].Value.ToString();
+                        var strExtensionThisUser = userRow.Cells["DTMFAccessID"].Value.ToString();
+
+                        var dtThisUserPersonalLists = new DataTable();
+                        var cmd = "SELECT * from vw_PersonalGroup where UserObjectID=?";
+                        var varFetchStatus = conn.FillDataTableBlocking(cmd, out dtThisUserPersonalLists, false, userRow.Cells["ObjectId"].Value);
+
+                        // A failed fetch, a null table and an empty table are all logged the same way,
+                        // as a user with no private lists.
+                        if (!varFetchStatus.Successful || dtThisUserPersonalLists == null || dtThisUserPersonalLists.Rows.Count == 0)
                         {
-                            Logger.Log("        Processing private list#" + rowPrivateList["NumericID"] + ": " + rowPrivateList["DisplayName"]);
-
-                            var strPrivateListNumericId = rowPrivateList["NumericID"].ToString();
-
-                            //get all the list subscribers
-                            cmd =
-                                "SELECT * from vw_PersonalGroupMember where PersonalGroupObjectID=? " +
-                                            "AND ((MemberContactObjectID IS NOT NULL) or (MemberGlobalUserObjectID IS NOT NULL))";
-                            var dtThisListMembers = new DataTable();
-                            // Each private list triggers its own member query, keyed by that
-                            // list's ObjectId.
-                            varFetchStatus = conn.FillDataTableBlocking(cmd, out dtThisListMembers, false, rowPrivateList["ObjectId"]);
-
-                            if (!varFetchStatus.Successful || dtThisListMembers == null || dtThisListMembers.Rows.Count == 0)
+                            Logger.Log("    User has no private lists defined");
+                        }
+                        else
+                        {
+                            //process all the private lists for this user
+                            foreach (DataRow rowPrivateList in dtThisUserPersonalLists.Rows)
                             {
-                                Logger.Log("            This list has no user or contacts as members");
-                            }
-                            else
-                            {
-                                foreach (DataRow rowMemberEntry in dtThisListMembers.Rows)
+                                Logger.Log("        Processing private list#" + rowPrivateList["NumericID"] + ": " + rowPrivateList["DisplayName"]);
+
+                                var strPrivateListNumericId = rowPrivateList["NumericID"].ToString();
+
+                                //get all the list subscribers
+                                cmd =
+                                    "SELECT * from vw_PersonalGroupMember where PersonalGroupObjectID=? " +
+                                                "AND ((MemberContactObjectID IS NOT NULL) or (MemberGlobalUserObjectID IS NOT NULL))";
+                                var dtThisListMembers = new DataTable();
+                                // Each private list triggers its own member query, keyed by that
+                                // list's ObjectId.
+                                varFetchStatus = conn.FillDataTableBlocking(cmd, out dtThisListMembers, false, rowPrivateList["ObjectId"]);
+
+                                if (!varFetchStatus.Successful || dtThisListMembers == null || dtThisListMembers.Rows.Count == 0)
                                 {
-                                    //*)add columns that make up this row
-                                    var strRow = "\"" + strAliasThisUser + "\",";
-                                    strRow = strRow + "\"" + strExtensionThisUser + "\",";
-                                    strRow = strRow + "\"" + strPrivateListNumericId + "\",";
+                                    Logger.Log("            This list has no user or contacts as members");
+                                }
+                                else
+                                {
+                                    foreach (DataRow rowMemberEntry in dtThisListMembers.Rows)
+                                    {
+                                        //*)add columns that make up this row
+                                        var strRow = "\"" + strAliasThisUser + "\",";
+                                        strRow = strRow + "\"" + strExtensionThisUser + "\",";
+                                        strRow = strRow + "\"" + strPrivateListNumericId + "\",";
 
-                                    string strMemberType;
-                                    string strMemberExtension;
-                                    string strMemberAlias;
-                                    // The member query returns rows where at least one of the two
-                                    // object id columns is set. A null column converts to an empty
-                                    // string, so a length over 10 picks the global user id and
-                                    // anything shorter falls through to the contact id.
-                                    if (rowMemberEntry["MemberGlobalUserObjectID"].ToString().Length > 10)
-                                    {
-                                        strMemberType = "USER";
-                                        strMemberExtension =
-                                            conn.GetPrimaryDtmfAccessId(rowMemberEntry["MemberGlobalUserObjectID"].ToString());
-                                        strMemberAlias = conn.GetAliasOfObject(rowMemberEntry["MemberGlobalUserObjectID"].ToString());
-                                    }
-                                    else
-                                    {
-                                        strMemberType = "CONTACT";
-                                        strMemberExtension =
-                                            conn.GetPrimaryDtmfAccessId(rowMemberEntry["MemberContactObjectID"].ToString());
-                                        strMemberAlias = conn.GetAliasOfObject(rowMemberEntry["MemberContactObjectID"].ToString());
-                                    }
+                                        string strMemberType;
+                                        string strMemberExtension;
+                                        string strMemberAlias;
+                                        // The member query returns rows where at least one of the two
+                                        // object id columns is set. A null column converts to an empty
+                                        // string, so a length over 10 picks the global user id and
+                                        // anything shorter falls through to the contact id.
+                                        if (rowMemberEntry["MemberGlobalUserObjectID"].ToString().Length > 10)
+                                        {
+                                            strMemberType = "USER";
+                                            strMemberExtension =
+                                                conn.GetPrimaryDtmfAccessId(rowMemberEntry["MemberGlobalUserObjectID"].ToString());
+                                            strMemberAlias = conn.GetAliasOfObject(rowMemberEntry["MemberGlobalUserObjectID"].ToString());
+                                        }
+                                        else
+                                        {
+                                            strMemberType = "CONTACT";
+                                            strMemberExtension =
+                                                conn.GetPrimaryDtmfAccessId(rowMemberEntry["MemberContactObjectID"].ToString());
+                                            strMemberAlias = conn.GetAliasOfObject(rowMemberEntry["MemberContactObjectID"].ToString());
+                                        }
 
-                                    strRow = strRow + "\"" + strMemberType + "\",";
-                                    strRow = strRow + "\"" + strMemberAlias + "\",";
-                                    strRow = strRow + "\"" + strMemberExtension + "\",";
-                                    try
-                                    {
-                                        sw.WriteLine(strRow);
-                                    }
-                                    catch (IOException ex)
-                                    {
-                                        MessageBox.Show(ex.Message, "IOException on file write in ExportPrivateListDataToCSVFile:" + ex.Message);
+                                        strRow = strRow + "\"" + strMemberType + "\",";
+                                        strRow = strRow + "\"" + strMemberAlias.Replace("\"", "\"\"") + "\",";
+                                        strRow = strRow + "\"" + strMemberExtension + "\"";
+                                        try
+                                        {
+                                            sw.WriteLine(strRow);
+                                        }
+                                        catch (IOException ex)
+                                        {
+                                            MessageBox.Show(ex.Message, "IOException on file write in ExportPrivateListDataToCSVFile:" + ex.Message);
+                                        }
                                     }
                                 }
                             }
                         }
                     }
+
+                    //*)increment the progress indicator
+                    IncramentProgressBar();
+                    // The counter resets once it passes 10, so DoEvents and the 2 ms sleep run on
+                    // every 11th row.
+                    intLoopCounter++;
+
+                    //allow the gui to process events to make it more responsive
+                    if (intLoopCounter > 10)
+                    {
+                        Application.DoEvents();
+                        Thread.Sleep(2);
+                        intLoopCounter = 0;
+                    }
                 }
 
-                //*)increment the progress indicator
-                IncramentProgressBar();
-                // The counter resets once it passes 10, so DoEvents and the 2 ms sleep run on
-                // every 11th row.
-                intLoopCounter++;
-
-                //allow the gui to process events to make it more responsive
-                if (intLoopCounter > 10)
-                {
-                    Application.DoEvents();
-                    Thread.Sleep(2);
-                    intLoopCounter = 0;
-                }
+                //done reading users
+                sw.Close();
             }
-
-            //done reading users
-            sw.Close();
+            catch (Exception err)
+            {
+                // The file is closed and the export is not reported as complete.
+                if (Debugger.IsAttached)
+                    Debugger.Break();
+                Logger.Log("(error) in ExportPrivateListDataToCSVFile on Page4_Execute:" + err, true, true);
+                sw.Close();
+                return;
+            }
             Logger.Log("Export complete");
 
             //allow the user to view the csv file
@@ -438,95 +451,107 @@ namespace Calranex.UnityConnection.DistributionListBuilder
                 return;
             }
 
-            //*) add header row
-            sw.WriteLine("LIST_ALIAS, LIST_EXTENSION, LIST_NAME, MEMBER_TYPE, MEMBER_ALIAS, MEMBER_EXTENSION, MEMBER_DISPLAY_NAME");
-
-            //process all the lists in the grid
-            var conn = GlobalItems.CurrentConnectionServer.DatabaseFunctions;
-            foreach (UltraGridRow listRow in Page3SelectMultiplePublicLists.Default.gridLists.Rows)
+            try
             {
-                //skip unselected lists
-                if (listRow.Cells["selected"].Value.Equals(true))
+                //*) add header row
+                sw.WriteLine("LIST_ALIAS, LIST_EXTENSION, LIST_NAME, MEMBER_TYPE, MEMBER_ALIAS, MEMBER_EXTENSION, MEMBER_DISPLAY_NAME");
+
+                //process all the lists in the grid
+                var conn = GlobalItems.CurrentConnectionServer.DatabaseFunctions;
+                foreach (UltraGridRow listRow in Page3SelectMultiplePublicLists.Default.gridLists.Rows)
                 {
-                    Logger.Log("Processing list:" + listRow.Cells["Alias"].Value);
-                    //get all the list members
-                    var cmd = "SELECT * from vw_DistributionListMember where DistributionListObjectID=?" +
-                              " AND ((MemberContactObjectID IS NOT NULL) or (MemberGlobalUserObjectID IS NOT NULL))";
-                    var dtThisListMembers = new DataTable();
-                    var varFetchStatus = conn.FillDataTableBlocking(cmd, out dtThisListMembers, false, listRow.Cells["ObjectId"].Value);
-
-                    if (!varFetchStatus.Successful || dtThisListMembers == null || dtThisListMembers.Rows.Count == 0)
+                    //skip unselected lists
+                    if (listRow.Cells["selected"].Value.Equals(true))
                     {
-                        Logger.Log("    This list contains no members that are users or contacts");
-                    }
-                    else
-                    {
-                        // Counts only the rows written for this list, for the log line after the
-                        // loop.
-                        var intListMembersProcessed = 0;
+                        Logger.Log("Processing list:" + listRow.Cells["Alias"].Value);
+                        //get all the list members
+                        var cmd = "SELECT * from vw_DistributionListMember where DistributionListObjectID=?" +
+                                  " AND ((MemberContactObjectID IS NOT NULL) or (MemberGlobalUserObjectID IS NOT NULL))";
+                        var dtThisListMembers = new DataTable();
+                        var varFetchStatus = conn.FillDataTableBlocking(cmd, out dtThisListMembers, false, listRow.Cells["ObjectId"].Value);
 
-                        //get alias, extension and displayname of the list
-                        var strAliasThisList = listRow.Cells["Alias"].Value.ToString();
-                        var strExtensionThisList = listRow.Cells["DTMFAccessID"].Value.ToString();
-                        var strDisplayNameThisList = listRow.Cells["DisplayName"].Value.ToString();
-
-                        foreach (DataRow rowMemberEntry in dtThisListMembers.Rows)
+                        if (!varFetchStatus.Successful || dtThisListMembers == null || dtThisListMembers.Rows.Count == 0)
                         {
-                            intListMembersProcessed++;
-
-                            //*)add columns that make up this row
-                            var strRow = "\"" + strAliasThisList + "\",";
-                            strRow = strRow + "\"" + strExtensionThisList + "\",";
-                            strRow = strRow + "\"" + strDisplayNameThisList + "\",";
-
-                            string strMemberType;
-                            string strMemberExtension;
-                            // Uses the same user-or-contact test as the private list export. Alias
-                            // and display name here come straight from the member row, not from
-                            // separate lookups.
-                            if (rowMemberEntry["MemberGlobalUserObjectID"].ToString().Length > 10)
-                            {
-                                strMemberType = "USER";
-                                strMemberExtension = conn.GetPrimaryDtmfAccessId(rowMemberEntry["MemberGlobalUserObjectID"].ToString());
-                            }
-                            else
-                            {
-                                strMemberType = "CONTACT";
-                                strMemberExtension = conn.GetPrimaryDtmfAccessId(rowMemberEntry["MemberContactObjectID"].ToString());
-                            }
-
-                            strRow = strRow + "\"" + strMemberType + "\",";
-                            strRow = strRow + "\"" + rowMemberEntry["Alias"] + "\",";
-                            strRow = strRow + "\"" + strMemberExtension + "\",";
-                            strRow = strRow + "\"" + rowMemberEntry["DisplayName"] + "\"";
-                            try
-                            {
-                                sw.WriteLine(strRow);
-                            }
-                            catch (IOException ex)
-                            {
-                                MessageBox.Show(ex.Message, "IOException on file write in ExportPublicListDataToCSVFile:" + ex.Message);
-                            }
+                            Logger.Log("    This list contains no members that are users or contacts");
                         }
-                        Logger.Log("        " + intListMembersProcessed + " members processed");
+                        else
+                        {
+                            // Counts only the rows written for this list, for the log line after the
+                            // loop.
+                            var intListMembersProcessed = 0;
+
+                            //get alias, extension and displayname of the list
+                            var strAliasThisList = listRow.Cells["Alias"].Value.ToString();
+                            var strExtensionThisList = listRow.Cells["DTMFAccessID"].Value.ToString();
+                            var strDisplayNameThisList = listRow.Cells["DisplayName"].Value.ToString();
+
+                            foreach (DataRow rowMemberEntry in dtThisListMembers.Rows)
+                            {
+                                intListMembersProcessed++;
+
+                                //*)add columns that make up this row
+                                var strRow = "\"" + strAliasThisList + "\",";
+                                strRow = strRow + "\"" + strExtensionThisList + "\",";
+                                strRow = strRow + "\"" + strDisplayNameThisList + "\",";
+
+                                string strMemberType;
+                                string strMemberExtension;
+                                // Uses the same user-or-contact test as the private list export. Alias
+                                // and display name here come straight from the member row, not from
+                                // separate lookups.
+                                if (rowMemberEntry["MemberGlobalUserObjectID"].ToString().Length > 10)
+                                {
+                                    strMemberType = "USER";
+                                    strMemberExtension = conn.GetPrimaryDtmfAccessId(rowMemberEntry["MemberGlobalUserObjectID"].ToString());
+                                }
+                                else
+                                {
+                                    strMemberType = "CONTACT";
+                                    strMemberExtension = conn.GetPrimaryDtmfAccessId(rowMemberEntry["MemberContactObjectID"].ToString());
+                                }
+
+                                strRow = strRow + "\"" + strMemberType + "\",";
+                                strRow = strRow + "\"" + rowMemberEntry["Alias"].ToString().Replace("\"", "\"\"") + "\",";
+                                strRow = strRow + "\"" + strMemberExtension + "\",";
+                                strRow = strRow + "\"" + rowMemberEntry["DisplayName"].ToString().Replace("\"", "\"\"") + "\"";
+                                try
+                                {
+                                    sw.WriteLine(strRow);
+                                }
+                                catch (IOException ex)
+                                {
+                                    MessageBox.Show(ex.Message, "IOException on file write in ExportPublicListDataToCSVFile:" + ex.Message);
+                                }
+                            }
+                            Logger.Log("        " + intListMembersProcessed + " members processed");
+                        }
                     }
+
+                    //allow the gui to process events to make it more responsive
+                    intLoopCounter++;
+                    if (intLoopCounter > 10)
+                    {
+                        Application.DoEvents();
+                        Thread.Sleep(2);
+                        intLoopCounter = 0;
+                    }
+
+                    //*)increment the progress indicator
+                    IncramentProgressBar();
                 }
 
-                //allow the gui to process events to make it more responsive
-                intLoopCounter++;
-                if (intLoopCounter > 10)
-                {
-                    Application.DoEvents();
-                    Thread.Sleep(2);
-                    intLoopCounter = 0;
-                }
-
-                //*)increment the progress indicator
-                IncramentProgressBar();
+                //done reading lists
+                sw.Close();
             }
-
-            //done reading lists
-            sw.Close();
+            catch (Exception err)
+            {
+                // The file is closed and the export is not reported as complete.
+                if (Debugger.IsAttached)
+                    Debugger.Break();
+                Logger.Log("(error) in ExportPublicListDataToCSVFile on Page4_Execute:" + err, true, true);
+                sw.Close();
+                return;
+            }
             Logger.Log("Export complete");
 
             //allow the user to view the csv file
@@ -548,12 +573,12 @@ namespace Calranex.UnityConnection.DistributionListBuilder
         private void ExportUserDataToCsvFile()
         {
             var intLoopCount = 0;
+            StreamWriter sw = null;
             try
             {
                 if (File.Exists(Page2ChooseList.Default.textCSVFilePath.Text))
                     File.Delete(Page2ChooseList.Default.textCSVFilePath.Text);
 
-                StreamWriter sw;
                 try
                 {
                     sw = new StreamWriter(new FileStream(Page2ChooseList.Default.textCSVFilePath.Text, FileMode.Create, FileAccess.Write));
@@ -576,11 +601,11 @@ namespace Calranex.UnityConnection.DistributionListBuilder
                     {
                         // Each field is trimmed and wrapped in double quotes, in the same order as
                         // the header columns.
-                        var strUserRow = "\"" + userRow.Cells["alias"].Value.ToString().Trim() + "\",";
+                        var strUserRow = "\"" + userRow.Cells["alias"].Value.ToString().Trim().Replace("\"", "\"\"") + "\",";
                         strUserRow = strUserRow + "\"" + userRow.Cells["firstname"].Value.ToString().Trim() + "\",";
                         strUserRow = strUserRow + "\"" + userRow.Cells["lastname"].Value.ToString().Trim() + "\",";
                         strUserRow = strUserRow + "\"" + userRow.Cells["dtmfaccessid"].Value.ToString().Trim() + "\",";
-                        strUserRow = strUserRow + "\"" + userRow.Cells["displayname"].Value.ToString().Trim() + "\",";
+                        strUserRow = strUserRow + "\"" + userRow.Cells["displayname"].Value.ToString().Trim().Replace("\"", "\"\"") + "\",";
                         strUserRow = strUserRow + "\"" + userRow.Cells["objectid"].Value.ToString().Trim() + "\"";
 
                         sw.WriteLine(strUserRow);
@@ -606,6 +631,9 @@ namespace Calranex.UnityConnection.DistributionListBuilder
                 if (Debugger.IsAttached)
                     Debugger.Break();
                 Logger.Log("(error) in ExportUserDataToCSVFile on PAge4_Execute:" + err, true, true);
+                // The file is closed and the export is not reported as complete.
+                sw?.Close();
+                return;
             }
 
             //inform the user that the export is complete
@@ -659,8 +687,8 @@ namespace Calranex.UnityConnection.DistributionListBuilder
                                                  userRow.Cells["ObjectId"].Value.ToString());
                         }
                         string strErrorMessage;
-                        // ExecuteProc returns a status object and an out message, and the branches
-                        // below use both of them.
+                        // ExecuteProc returns a status object and, out, the object id of the new
+                        // membership, and the branches below use both of them.
                         var varCommandStatus = conn.ExecuteProc(out strErrorMessage);
 
                         if (!varCommandStatus.Successful)
