@@ -18,18 +18,18 @@ namespace Calranex.UnityConnection.DistributionListBuilder
 		//these vars are used to store the last processed user,
 		//to reduce the number of times we need to read the
 		//recordset values and requeries
-		private static string _bAddMemberToPrivateListStrLastProcessedUserAlias = "";
+		private static string _strLastProcessedUserAlias = "";
 		/// <summary>
 		/// The owner cache is emptied at the start of each import, so an owner cached by an
 		/// earlier import is checked against the grid's selection again.
 		/// </summary>
-		private static string _bAddMemberToPrivateListStrLastProcessedUserExtension = "";
-		private static string _bAddMemberToPrivateListStrLastProcessedUserObjectId = "";
-		private static string _bAddMemberToPrivateListStrLastProcessedPrivateListObjectId = "";
+		private static string _strLastProcessedUserExtension = "";
+		private static string _strLastProcessedUserObjectId = "";
+		private static string _strLastProcessedPrivateListObjectId = "";
 		/// <summary>
 		/// -1 marks "no list cached"; valid list IDs are 1 to 100, so it never matches a real row.
 		/// </summary>
-		private static int _bAddMemberToPrivateListILastprocessedPrivateListId = -1;
+		private static int _iLastProcessedPrivateListId = -1;
 
 		/// <summary>
 		/// Reads the previously selected csv file (Page2_ChooseList) to update the lists
@@ -46,11 +46,11 @@ namespace Calranex.UnityConnection.DistributionListBuilder
 			int fieldMemberAlias = -1;
 			int fieldMemberExtension = -1;
 
-			_bAddMemberToPrivateListStrLastProcessedUserAlias = "";
-			_bAddMemberToPrivateListStrLastProcessedUserExtension = "";
-			_bAddMemberToPrivateListStrLastProcessedUserObjectId = "";
-			_bAddMemberToPrivateListStrLastProcessedPrivateListObjectId = "";
-			_bAddMemberToPrivateListILastprocessedPrivateListId = -1;
+			_strLastProcessedUserAlias = "";
+			_strLastProcessedUserExtension = "";
+			_strLastProcessedUserObjectId = "";
+			_strLastProcessedPrivateListObjectId = "";
+			_iLastProcessedPrivateListId = -1;
 
 			if (!File.Exists(Page2ChooseList.Default.textCSVFilePath.Text))
 			{
@@ -219,19 +219,19 @@ namespace Calranex.UnityConnection.DistributionListBuilder
 				string strOwningUserObjectId;
 				// The alias is compared without case but the extension is compared exactly, so
 				// "1001" and " 1001" count as different owners.
-				if (_bAddMemberToPrivateListStrLastProcessedUserAlias.Equals(strUserAlias, StringComparison.InvariantCultureIgnoreCase) && strUserExtension.Equals(_bAddMemberToPrivateListStrLastProcessedUserExtension) && _bAddMemberToPrivateListStrLastProcessedUserObjectId.Length > 0)
+				if (_strLastProcessedUserAlias.Equals(strUserAlias, StringComparison.InvariantCultureIgnoreCase) && strUserExtension.Equals(_strLastProcessedUserExtension) && _strLastProcessedUserObjectId.Length > 0)
 				{
-					strOwningUserObjectId = _bAddMemberToPrivateListStrLastProcessedUserObjectId;
+					strOwningUserObjectId = _strLastProcessedUserObjectId;
 				}
 				else
 				{
 					// On an owner change the cached list is cleared too, so a list number is never
 					// reused across owners.
-					_bAddMemberToPrivateListStrLastProcessedUserAlias = "";
-					_bAddMemberToPrivateListStrLastProcessedUserExtension = "";
-					_bAddMemberToPrivateListStrLastProcessedUserObjectId = "";
-					_bAddMemberToPrivateListStrLastProcessedPrivateListObjectId = "";
-					_bAddMemberToPrivateListILastprocessedPrivateListId = -1;
+					_strLastProcessedUserAlias = "";
+					_strLastProcessedUserExtension = "";
+					_strLastProcessedUserObjectId = "";
+					_strLastProcessedPrivateListObjectId = "";
+					_iLastProcessedPrivateListId = -1;
 
 					//if the user alias/extension match, get the user object ID based on the alianment agaisnt
 					//the user selection grid (this function automatically bypasses non-selected users)
@@ -257,17 +257,17 @@ namespace Calranex.UnityConnection.DistributionListBuilder
 				}
 
 				//store this for quick lookups on consecutive CSV lines
-				_bAddMemberToPrivateListStrLastProcessedUserAlias = strUserAlias;
-				_bAddMemberToPrivateListStrLastProcessedUserExtension = strUserExtension;
-				_bAddMemberToPrivateListStrLastProcessedUserObjectId = strOwningUserObjectId;
+				_strLastProcessedUserAlias = strUserAlias;
+				_strLastProcessedUserExtension = strUserExtension;
+				_strLastProcessedUserObjectId = strOwningUserObjectId;
 
 				//search for an existing list with the ID and create if it doesn't exist
-				string iPrivateListObjectId;
+				string strPrivateListObjectId;
 				// The cached list is reused only while consecutive rows share both the owner and
 				// the list number; a CSV sorted by owner and then list avoids repeat queries.
-				if (_bAddMemberToPrivateListILastprocessedPrivateListId == iPrivateListId && _bAddMemberToPrivateListStrLastProcessedPrivateListObjectId.Length > 0)
+				if (_iLastProcessedPrivateListId == iPrivateListId && _strLastProcessedPrivateListObjectId.Length > 0)
 				{
-					iPrivateListObjectId = _bAddMemberToPrivateListStrLastProcessedPrivateListObjectId;
+					strPrivateListObjectId = _strLastProcessedPrivateListObjectId;
 				}
 				else
 				{
@@ -276,16 +276,16 @@ namespace Calranex.UnityConnection.DistributionListBuilder
 
 					// The list ID is cached before the lookup, but the object ID stays empty on
 					// failure, so the next row tries the lookup again.
-					_bAddMemberToPrivateListILastprocessedPrivateListId = iPrivateListId;
+					_iLastProcessedPrivateListId = iPrivateListId;
 
-					iPrivateListObjectId = FindPrivateList(strOwningUserObjectId, iPrivateListId);
+					strPrivateListObjectId = FindPrivateList(strOwningUserObjectId, iPrivateListId);
 
-					if (string.IsNullOrEmpty(iPrivateListObjectId))
+					if (string.IsNullOrEmpty(strPrivateListObjectId))
 					{
 						Logger.Log("(error) private list was not found or could not be created for user with alias=" + strUserAlias + " and listID=" + iPrivateListId);
 						return false;
 					}
-					_bAddMemberToPrivateListStrLastProcessedPrivateListObjectId = iPrivateListObjectId;
+					_strLastProcessedPrivateListObjectId = strPrivateListObjectId;
 				}
 
 				//lookup the objectId of the new member
@@ -306,7 +306,7 @@ namespace Calranex.UnityConnection.DistributionListBuilder
 					{
 						Logger.Log(string.Format("    Adding User: extension - {0}.", strMemberExtension));
 					}
-					if (AddUserOrContactToPrivateList(iPrivateListObjectId, strMemberType, strMemberObjectId))
+					if (AddUserOrContactToPrivateList(strPrivateListObjectId, strMemberType, strMemberObjectId))
 					{
 						returnValue = true;
 					}
@@ -528,9 +528,9 @@ namespace Calranex.UnityConnection.DistributionListBuilder
 					return false;
 				}
 
-				int iSearchId;
+				int iMatchCount;
 
-				if (GlobalItems.CurrentConnectionServer.DatabaseFunctions.FindUserByAliasOrExtension(strMemberAlias, strMemberExtension, false, out iSearchId, out strMemberObjectId, out strError))
+				if (GlobalItems.CurrentConnectionServer.DatabaseFunctions.FindUserByAliasOrExtension(strMemberAlias, strMemberExtension, false, out iMatchCount, out strMemberObjectId, out strError))
 				{
 					returnValue = true;
 				}

@@ -6,7 +6,6 @@ namespace Calranex.UnityConnection.DistributionListBuilder
     using System.Diagnostics;
     using System.Linq;
     using System.Windows.Forms;
-    using Calranex.UnityConnection.DistributionListBuilder;
     using Calranex.Unity.Connection;
     using Calranex.Utility;
         using LumenWorks.Framework.IO.Csv;
@@ -19,9 +18,9 @@ namespace Calranex.UnityConnection.DistributionListBuilder
         /// Holds the last list resolved by AddMemberToPublicList, so consecutive rows for the same
         /// list skip the grid lookup. Each call to BulkImportPublicListData starts them empty.
         /// </summary>
-        static string _addMemberToPublicListStrLastProcessedListAlias = "";
-        static string _addMemberToPublicListStrLastProcessedListExtension = "";
-        static string _addMemberToPublicListStrLastprocessedListObjectId = "";
+        static string _strLastProcessedListAlias = "";
+        static string _strLastProcessedListExtension = "";
+        static string _strLastProcessedListObjectId = "";
 
         public static void BulkImportPublicListData() {
             int iBadRows = 0;
@@ -35,9 +34,9 @@ namespace Calranex.UnityConnection.DistributionListBuilder
             int iColMemberExtensionIndex = -1;
 
             // A list cached by an earlier import is checked against the grid's selection again.
-            _addMemberToPublicListStrLastProcessedListAlias = "";
-            _addMemberToPublicListStrLastProcessedListExtension = "";
-            _addMemberToPublicListStrLastprocessedListObjectId = "";
+            _strLastProcessedListAlias = "";
+            _strLastProcessedListExtension = "";
+            _strLastProcessedListObjectId = "";
 
             try {
                 if (!System.IO.File.Exists(Page2ChooseList.Default.textCSVFilePath.Text)) {
@@ -164,17 +163,17 @@ namespace Calranex.UnityConnection.DistributionListBuilder
                 // matches exactly, and a non-empty object id is held. Rows for one list that sit
                 // next to each other in the file reuse the id. Any change of list forces a fresh
                 // lookup.
-                if (string.Compare(_addMemberToPublicListStrLastProcessedListAlias, strListAlias, StringComparison.InvariantCultureIgnoreCase) == 0 &
-                strListExtension.Equals(_addMemberToPublicListStrLastProcessedListExtension) &
-                _addMemberToPublicListStrLastprocessedListObjectId.Length > 0) {
-                    strListObjectId = _addMemberToPublicListStrLastprocessedListObjectId;
+                if (string.Compare(_strLastProcessedListAlias, strListAlias, StringComparison.InvariantCultureIgnoreCase) == 0 &
+                strListExtension.Equals(_strLastProcessedListExtension) &
+                _strLastProcessedListObjectId.Length > 0) {
+                    strListObjectId = _strLastProcessedListObjectId;
                 }
                 else {
                     // The cache is cleared before the lookup. If the lookup or creation fails, the
                     // next row cannot pick up the previous list's id.
-                    _addMemberToPublicListStrLastProcessedListAlias = "";
-                    _addMemberToPublicListStrLastProcessedListExtension = "";
-                    _addMemberToPublicListStrLastprocessedListObjectId = "";
+                    _strLastProcessedListAlias = "";
+                    _strLastProcessedListExtension = "";
+                    _strLastProcessedListObjectId = "";
 
                     // A list is created only when a matching grid row is selected and its ObjectId
                     // cell is empty. A row that is found but unselected, or not found at all, is
@@ -199,9 +198,9 @@ namespace Calranex.UnityConnection.DistributionListBuilder
                 }
                 // The cache is written on both paths. After a creation it holds the new object id,
                 // so later rows for that list do not create it again.
-                _addMemberToPublicListStrLastProcessedListAlias = strListAlias;
-                _addMemberToPublicListStrLastProcessedListExtension = strListExtension;
-                _addMemberToPublicListStrLastprocessedListObjectId = strListObjectId;
+                _strLastProcessedListAlias = strListAlias;
+                _strLastProcessedListExtension = strListExtension;
+                _strLastProcessedListObjectId = strListObjectId;
 
                 string strMemberObjectId;
                 // && stops at the member lookup, so nothing is written to the list when the member
@@ -322,8 +321,7 @@ namespace Calranex.UnityConnection.DistributionListBuilder
             strListObjectId = "";
             try {
                 //Search grid for matching alias
-                foreach (UltraGridRow ugrGrid in Page3SelectMultiplePublicLists.Default.gridLists.Rows){
-                    UltraGridRow row = ugrGrid;
+                foreach (UltraGridRow row in Page3SelectMultiplePublicLists.Default.gridLists.Rows){
                     // Aliases are searched first, ignoring case. The first matching row decides
                     // the result and returns at once, even when that row is not selected.
                     // Extensions are searched only when no alias matches.
@@ -337,8 +335,7 @@ namespace Calranex.UnityConnection.DistributionListBuilder
                 }
                 //Alias specified for public list to update not found in selected grid list of public list aliases,
                 //now check for extension
-                foreach (UltraGridRow ugrGrid in Page3SelectMultiplePublicLists.Default.gridLists.Rows) {
-                    UltraGridRow row = ugrGrid;
+                foreach (UltraGridRow row in Page3SelectMultiplePublicLists.Default.gridLists.Rows) {
                     // An empty extension can match a grid row whose DTMFAccessID cell is also
                     // empty.
                     if (strListExtension.Equals(row.Cells["DTMFAccessID"].Value.ToString(), StringComparison.InvariantCultureIgnoreCase)) {
@@ -372,8 +369,7 @@ namespace Calranex.UnityConnection.DistributionListBuilder
             // up as a contact here. The type is checked again when the member is added.
             if (strMemberType.Equals("USER", StringComparison.InvariantCultureIgnoreCase)) {
                 string strError;
-                int unusedVarWithOutParam;
-                if (GlobalItems.CurrentConnectionServer.DatabaseFunctions.FindUserByAliasOrExtension(strMemberAlias, strMemberExtension, false, out unusedVarWithOutParam, out strMemberObjectId, out strError)) {
+                if (GlobalItems.CurrentConnectionServer.DatabaseFunctions.FindUserByAliasOrExtension(strMemberAlias, strMemberExtension, false, out _, out strMemberObjectId, out strError)) {
                     return true;
                 }
                 Logger.Log("    " + strError, true, true);
