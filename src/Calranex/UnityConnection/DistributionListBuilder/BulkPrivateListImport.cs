@@ -175,7 +175,7 @@ namespace Calranex.UnityConnection.DistributionListBuilder
 									}
 									// The progress bar only advances for rows that reach the add step,
 									// not for rows rejected above.
-									Page4Execute.Default.IncramentProgressBar();
+									Page4Execute.Default.IncrementProgressBar();
 								}
 							}
 						}

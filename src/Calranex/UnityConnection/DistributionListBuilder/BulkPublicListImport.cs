@@ -134,7 +134,7 @@ namespace Calranex.UnityConnection.DistributionListBuilder
                                         }
                                         // The progress bar moves only for rows that pass
                                         // validation. Rows rejected above do not advance it.
-                                        Page4Execute.Default.IncramentProgressBar();
+                                        Page4Execute.Default.IncrementProgressBar();
                                     }
                                 }
                                 failureLog.StopLogging();

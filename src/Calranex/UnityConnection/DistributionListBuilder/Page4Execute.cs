@@ -247,15 +247,15 @@ namespace Calranex.UnityConnection.DistributionListBuilder
 
         #region "Users"
 
-        private delegate void IncramentProgressBarDelegate();
+        private delegate void IncrementProgressBarDelegate();
 
-        public void IncramentProgressBar()
+        public void IncrementProgressBar()
         {
             // Called once per grid row from worker threads. Invoke re-enters this method on the
             // progress bar's thread, so the increment itself always runs there.
             if (ProgressBar1.InvokeRequired)
             {
-                ProgressBar1.Invoke(new IncramentProgressBarDelegate(IncramentProgressBar));
+                ProgressBar1.Invoke(new IncrementProgressBarDelegate(IncrementProgressBar));
             }
             else
                 if (ProgressBar1.Value < ProgressBar1.Maximum)
@@ -386,7 +386,7 @@ namespace Calranex.UnityConnection.DistributionListBuilder
                     }
 
                     //*)increment the progress indicator
-                    IncramentProgressBar();
+                    IncrementProgressBar();
                     // The counter resets once it passes 10, so DoEvents and the 2 ms sleep run on
                     // every 11th row.
                     intLoopCounter++;
@@ -537,7 +537,7 @@ namespace Calranex.UnityConnection.DistributionListBuilder
                     }
 
                     //*)increment the progress indicator
-                    IncramentProgressBar();
+                    IncrementProgressBar();
                 }
 
                 //done reading lists
@@ -621,7 +621,7 @@ namespace Calranex.UnityConnection.DistributionListBuilder
                     }
 
                     //*)increment the progress indicator
-                    IncramentProgressBar();
+                    IncrementProgressBar();
                 }
 
                 sw.Close();
@@ -686,17 +686,17 @@ namespace Calranex.UnityConnection.DistributionListBuilder
                             conn.AddCommandParam("pMemberGlobalUserObjectId", IfxType.Char,
                                                  userRow.Cells["ObjectId"].Value.ToString());
                         }
-                        string strErrorMessage;
+                        string strNewMemberObjectId;
                         // ExecuteProc returns a status object and, out, the object id of the new
                         // membership, and the branches below use both of them.
-                        var varCommandStatus = conn.ExecuteProc(out strErrorMessage);
+                        var varCommandStatus = conn.ExecuteProc(out strNewMemberObjectId);
 
                         if (!varCommandStatus.Successful)
                         {
                             Logger.Log("        User already a member of the public list:" + varCommandStatus);
                             Logger.Log("[debug] error returned from memberadd operation=" + varCommandStatus, true, true, true, true);
                         }
-                        else if (strErrorMessage.Length == 0)
+                        else if (strNewMemberObjectId.Length == 0)
                         {
                             Logger.Log("    User already a member of the distribution list");
                         }
@@ -705,7 +705,7 @@ namespace Calranex.UnityConnection.DistributionListBuilder
                             Logger.Log("    User Added");
                         }
                     }
-                    IncramentProgressBar();
+                    IncrementProgressBar();
                 }
             }
             catch (Exception err)
@@ -742,15 +742,15 @@ namespace Calranex.UnityConnection.DistributionListBuilder
                         conn.AddCommandParam("pPersonalGroupObjectId", IfxType.Char, strPrivateDlObjectId);
                         conn.AddCommandParam("pMemberGlobalUserObjectId", IfxType.Char,
                                              userRow.Cells["ObjectId"].Value.ToString());
-                        string strErrorMessage;
-                        var varCommandStatus = conn.ExecuteProc(out strErrorMessage);
+                        string strNewMemberObjectId;
+                        var varCommandStatus = conn.ExecuteProc(out strNewMemberObjectId);
 
                         if (!varCommandStatus.Successful)
                         {
                             Logger.Log("        User already a member of the private list:" + varCommandStatus);
                             Logger.Log("[debug] error returned from memberadd operation=" + varCommandStatus, true, true, true, true);
                         }
-                        else if (strErrorMessage.Length == 0)
+                        else if (strNewMemberObjectId.Length == 0)
                         {
                             Logger.Log("        User already a member of the personal list");
                         }
@@ -759,7 +759,7 @@ namespace Calranex.UnityConnection.DistributionListBuilder
                             Logger.Log("    User Added");
                         }
                     }
-                    IncramentProgressBar();
+                    IncrementProgressBar();
                 }
             }
             catch (Exception err)
