@@ -63,7 +63,7 @@ Partial Public Class Page2_ChooseList
             comboPrivateListID.SelectedIndex = 0
         End If
     End Sub
-    Private Sub LoadPartitionDown()
+    Private Sub LoadPartitionDropDown()
         Dim odbcCMD As New Odbc.OdbcCommand
         Dim odbcDR As Odbc.OdbcDataReader
         Dim ConnectionObject1 As ConnectionObject

@@ -166,7 +166,7 @@ Public Class Page3_SelectMultiplePublicLists
                         Debugger.Break()
                     End If
 
-                    Call DumpParsingErroLine(swErrors, aCSVFields, "Invalid column count")
+                    Call DumpParsingErrorLine(swErrors, aCSVFields, "Invalid column count")
                     Continue While
 
                 End If
@@ -185,7 +185,7 @@ Public Class Page3_SelectMultiplePublicLists
                 ' add to grid
                 If Not AddListByAliasOrExtension(strAlias, strExtension, strDisplayName) Then
                     intFailures += 1
-                    Call DumpParsingErroLine(swErrors, aCSVFields, "No match found for list by alias or extension")
+                    Call DumpParsingErrorLine(swErrors, aCSVFields, "No match found for list by alias or extension")
                 Else
                     ' Here on success
                     intSuccess = intSuccess + 1
@@ -210,7 +210,7 @@ Public Class Page3_SelectMultiplePublicLists
                     Debugger.Break()
                 End If
 
-                Call DumpParsingErroLine(swErrors, New String() {myTextFieldParser.ErrorLine}, "Invalid line format")
+                Call DumpParsingErrorLine(swErrors, New String() {myTextFieldParser.ErrorLine}, "Invalid line format")
             End Try
 
 
@@ -366,7 +366,7 @@ endit:
 
     End Function
 
-    Private Sub Page4_SelectUsers_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Resize
+    Private Sub Page3_SelectMultiplePublicLists_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Resize
 
         ' Keeps the label 53 pixels above the bottom edge of the form as it resizes.
         lblUsersInGrid.Top = Me.Size.Height - lblUsersInGrid.Size.Height - 53

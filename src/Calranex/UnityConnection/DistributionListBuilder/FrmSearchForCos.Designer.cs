@@ -41,8 +41,8 @@ namespace Calranex.UnityConnection.DistributionListBuilder
         {
             System.ComponentModel.ComponentResourceManager resources = new System.ComponentModel.ComponentResourceManager(typeof(FrmSearchForCos));
             this.textSearchString = new System.Windows.Forms.TextBox();
-            this.Activated += new System.EventHandler(this.FrmSearchForDl_Activated);
-            this.Load += new System.EventHandler(this.FrmSearchForDl_Load);
+            this.Activated += new System.EventHandler(this.FrmSearchForCos_Activated);
+            this.Load += new System.EventHandler(this.FrmSearchForCos_Load);
             this.gridCOS = new Infragistics.Win.UltraWinGrid.UltraGrid();
             this.gridCOS.DoubleClickRow += new Infragistics.Win.UltraWinGrid.DoubleClickRowEventHandler(this.GridCos_DoubleClickRow);
             this.buttonFind = new System.Windows.Forms.Button();

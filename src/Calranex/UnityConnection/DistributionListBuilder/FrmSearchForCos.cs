@@ -141,10 +141,10 @@ namespace Calranex.UnityConnection.DistributionListBuilder
         }
 
         //******************************************************************************
-        //	Procedure:	frmSearchForDL_Activated
+        //	Procedure:	frmSearchForCos_Activated
         //	Description:this form gets clobered by any of the other popup forms
         //******************************************************************************
-        public void FrmSearchForDl_Activated(System.Object sender, System.EventArgs e)
+        public void FrmSearchForCos_Activated(System.Object sender, System.EventArgs e)
         {
             textSearchString.Text = "";
             textSearchString.Focus();
@@ -158,10 +158,10 @@ namespace Calranex.UnityConnection.DistributionListBuilder
         }
 
         //******************************************************************************
-        //	Procedure:	frmSearchForDl_Load
+        //	Procedure:	frmSearchForCos_Load
         //	Description:Populate the search in combo box
         //******************************************************************************
-        public void FrmSearchForDl_Load(System.Object sender, System.EventArgs e)
+        public void FrmSearchForCos_Load(System.Object sender, System.EventArgs e)
         {
             // This runs once per form instance before the first Activated, which then sets
             // CancelHit back to true.

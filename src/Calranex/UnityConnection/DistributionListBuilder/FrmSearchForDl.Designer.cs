@@ -148,7 +148,7 @@ namespace Calranex.UnityConnection.DistributionListBuilder
             this.gridDLs.Size = new System.Drawing.Size(688, 269);
             this.gridDLs.TabIndex = 17;
             this.gridDLs.Text = "UltraGrid1";
-            this.gridDLs.DoubleClickRow += new Infragistics.Win.UltraWinGrid.DoubleClickRowEventHandler(this.Griddls_DoubleClickRow);
+            this.gridDLs.DoubleClickRow += new Infragistics.Win.UltraWinGrid.DoubleClickRowEventHandler(this.GridDls_DoubleClickRow);
             //
             //GroupBox1
             //

@@ -270,7 +270,7 @@ namespace Calranex.UnityConnection.DistributionListBuilder
             Hide();
         }
 
-        public void Griddls_DoubleClickRow(object sender, DoubleClickRowEventArgs e)
+        public void GridDls_DoubleClickRow(object sender, DoubleClickRowEventArgs e)
         {
             ReturnSelectedDl();
         }

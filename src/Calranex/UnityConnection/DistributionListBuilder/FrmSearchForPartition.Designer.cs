@@ -50,9 +50,9 @@ namespace Calranex.UnityConnection.DistributionListBuilder
             Infragistics.Win.Appearance appearance18 = new Infragistics.Win.Appearance();
             System.ComponentModel.ComponentResourceManager resources = new System.ComponentModel.ComponentResourceManager(typeof(FrmSearchForPartition));
             this.gridPartition = new Infragistics.Win.UltraWinGrid.UltraGrid();
-            this.Activated += new System.EventHandler(FrmSearchForDl_Activated);
-            this.Load += new System.EventHandler(FrmSearchForDl_Load);
-            this.gridPartition.DoubleClickRow += new Infragistics.Win.UltraWinGrid.DoubleClickRowEventHandler(this.GridCos_DoubleClickRow);
+            this.Activated += new System.EventHandler(FrmSearchForPartition_Activated);
+            this.Load += new System.EventHandler(FrmSearchForPartition_Load);
+            this.gridPartition.DoubleClickRow += new Infragistics.Win.UltraWinGrid.DoubleClickRowEventHandler(this.GridPartition_DoubleClickRow);
             this.buttonFind = new System.Windows.Forms.Button();
             this.buttonFind.Click += new System.EventHandler(ButtonFind_Click);
             this.buttonCancel = new System.Windows.Forms.Button();
@@ -355,7 +355,7 @@ namespace Calranex.UnityConnection.DistributionListBuilder
             this.buttonOK.Enabled = true;
         }
 
-        public void FrmSearchForDl_Activated(object sender, EventArgs e)
+        public void FrmSearchForPartition_Activated(object sender, EventArgs e)
         {
             this.textSearchString.Text = "";
             this.textSearchString.Focus();
@@ -364,7 +364,7 @@ namespace Calranex.UnityConnection.DistributionListBuilder
             this.CancelHit = true;
         }
 
-        public void FrmSearchForDl_Load(object sender, EventArgs e)
+        public void FrmSearchForPartition_Load(object sender, EventArgs e)
         {
             // default to a starts with search
             this.comboSearchAs.SelectedIndex = 0;
@@ -400,7 +400,7 @@ namespace Calranex.UnityConnection.DistributionListBuilder
             this.Hide();
         }
 
-        public void GridCos_DoubleClickRow(object sender, Infragistics.Win.UltraWinGrid.DoubleClickRowEventArgs e)
+        public void GridPartition_DoubleClickRow(object sender, Infragistics.Win.UltraWinGrid.DoubleClickRowEventArgs e)
         {
             this.ReturnSelectedPartition();
         }

@@ -133,7 +133,7 @@ namespace Calranex.UnityConnection.DistributionListBuilder
 		/// </summary>
 		/// <param name="pValues"></param>
 		/// <returns></returns>
-		internal static string AttayToCommaSeperatedString(string[] pValues)
+		internal static string ArrayToCommaSeparatedString(string[] pValues)
 		{
 			string strReturn = "";
 			foreach (string x in pValues)

@@ -88,7 +88,7 @@ namespace Calranex.UnityConnection.DistributionListBuilder
 				labelTitle.Text = "Create New Public Distribution List";
 				UltraTabControl1.SelectedTab = UltraTabControl1.Tabs[0];
 				buttonNext.Enabled = textNewDLObjectId.Text.Length > 0;
-				LoadPartitionDown();
+				LoadPartitionDropDown();
 			}
 			else if (page1.radioAddUserToPublicDL.Checked)
 			{
@@ -150,7 +150,7 @@ namespace Calranex.UnityConnection.DistributionListBuilder
 				comboPrivateListID.SelectedIndex = 0;
 		}
 
-		private void LoadPartitionDown()
+		private void LoadPartitionDropDown()
 		{
 			comboNewDLPartition.Items.Clear();
 			DataTable partitions;

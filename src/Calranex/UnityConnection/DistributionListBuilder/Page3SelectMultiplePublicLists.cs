@@ -72,7 +72,7 @@ namespace Calranex.UnityConnection.DistributionListBuilder
                 Page4Execute.Default.ReloadData = true;
         }
 
-        public void Page3SelectMultiplPublicLists_Load(object sender, System.EventArgs e)
+        public void Page3SelectMultiplePublicLists_Load(object sender, System.EventArgs e)
         {
             // Load does not fetch data. The first fetch happens in the Shown handler, once the
             // page is visible.
@@ -447,7 +447,7 @@ namespace Calranex.UnityConnection.DistributionListBuilder
             }
         }
 
-        private void DumpParsingErroLine(StreamWriter fileOutput, string[] strValues, string strErrorReason)
+        private void DumpParsingErrorLine(StreamWriter fileOutput, string[] strValues, string strErrorReason)
         {
             if (fileOutput == null) {
                 if (System.Diagnostics.Debugger.IsAttached)
@@ -464,7 +464,7 @@ namespace Calranex.UnityConnection.DistributionListBuilder
 
             // Writes the reason in quotes followed by the values. Nothing is written when the
             // writer or reason is missing, or when the values join to an empty line.
-            string strLine = GlobalItems.AttayToCommaSeperatedString(strValues);
+            string strLine = GlobalItems.ArrayToCommaSeparatedString(strValues);
             if (strLine.Length > 0) {
                 strLine = "\"" + strErrorReason + "\"," + strLine;
                 fileOutput.WriteLine(strLine);
@@ -576,7 +576,7 @@ namespace Calranex.UnityConnection.DistributionListBuilder
             }
         }
 
-        public void Page4_SelectUsers_Resize(object sender, System.EventArgs e)
+        public void Page3SelectMultiplePublicLists_Resize(object sender, System.EventArgs e)
         {
             //====================
             //Adjust location for the labelUsers label

@@ -213,9 +213,9 @@ namespace Calranex.UnityConnection.DistributionListBuilder
             this.Controls.Add(this.gridLists);
             this.Name = "Page3SelectMultiplePublicLists";
             this.Activated += new System.EventHandler(this.Page3_SelectMultiplePublicLists_Activated);
-            this.Load += new System.EventHandler(this.Page3SelectMultiplPublicLists_Load);
+            this.Load += new System.EventHandler(this.Page3SelectMultiplePublicLists_Load);
             this.Shown += new System.EventHandler(this.Page3SelectMultiplePublicLists_Shown);
-            this.Resize += new System.EventHandler(this.Page4_SelectUsers_Resize);
+            this.Resize += new System.EventHandler(this.Page3SelectMultiplePublicLists_Resize);
             this.Controls.SetChildIndex(this.gridLists, 0);
             this.Controls.SetChildIndex(this.lblUsersInGrid, 0);
             this.Controls.SetChildIndex(this.checkSelectAll, 0);

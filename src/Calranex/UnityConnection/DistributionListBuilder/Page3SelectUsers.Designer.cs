@@ -293,7 +293,7 @@ namespace Calranex.UnityConnection.DistributionListBuilder
 			this.Name = "Page3SelectUsers";
 			this.Activated += new System.EventHandler(this.Page3_SelectUsers_Activated);
 			this.Load += new System.EventHandler(this.Page3SelectUsers_Load);
-			this.Resize += new System.EventHandler(this.Page4_SelectUsers_Resize);
+			this.Resize += new System.EventHandler(this.Page3SelectUsers_Resize);
 			this.Controls.SetChildIndex(this.comboSubscriberSelectionType, 0);
 			this.Controls.SetChildIndex(this.buttonAddUsersToGrid, 0);
 			this.Controls.SetChildIndex(this.textGeneric, 0);

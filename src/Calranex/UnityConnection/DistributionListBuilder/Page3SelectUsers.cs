@@ -864,7 +864,7 @@ namespace Calranex.UnityConnection.DistributionListBuilder
 
         #endregion /CSV Handling
 
-        public void Page4_SelectUsers_Resize(object sender, System.EventArgs e)
+        public void Page3SelectUsers_Resize(object sender, System.EventArgs e)
         {
             // Keeps the user count label near the bottom edge as the page resizes; 53 leaves room
             // for the wizard buttons below the grid.
