@@ -280,11 +280,11 @@ namespace Calranex.UnityConnection.DistributionListBuilder
 
                 // The member type is compared again here, ignoring case. Any value other than USER
                 // or CONTACT is rejected before the procedure runs.
-                if ((string.Compare(strMemberType, "USER", StringComparison.InvariantCultureIgnoreCase) == 0)) {
+                if (string.Compare(strMemberType, "USER", StringComparison.InvariantCultureIgnoreCase) == 0) {
                     conn.AddCommandParam ("pMemberGlobalUserObjectID", IfxType.Char, strMemberObjectId);
                     conn.AddCommandParam ("pMemberContactObjectID", IfxType.Char, "NULL");
                 }
-                else if ((string.Compare(strMemberType, "CONTACT", StringComparison.InvariantCultureIgnoreCase) == 0)) {
+                else if (string.Compare(strMemberType, "CONTACT", StringComparison.InvariantCultureIgnoreCase) == 0) {
                     conn.AddCommandParam ("pMemberContactObjectID", IfxType.Char, strMemberObjectId);
                     conn.AddCommandParam ("pMemberGlobalUserObjectID", IfxType.Char, "NULL");
                 }

@@ -7,7 +7,6 @@ using System.Data;
 
 using Calranex.Unity.Connection;
 using Calranex.Utility;
-using Calranex.UnityConnection.DistributionListBuilder;
 
 
 

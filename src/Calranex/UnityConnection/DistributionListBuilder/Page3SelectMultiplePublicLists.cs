@@ -68,7 +68,7 @@ namespace Calranex.UnityConnection.DistributionListBuilder
 
             // Returning to this page makes the next page reload its data, since the selection may
             // have changed.
-            if ((Page4Execute.Default != null))
+            if (Page4Execute.Default != null)
                 Page4Execute.Default.ReloadData = true;
         }
 
@@ -86,7 +86,7 @@ namespace Calranex.UnityConnection.DistributionListBuilder
 
         private void CloseSplash()
         {
-            if ((_splashScreen == null))
+            if (_splashScreen == null)
                 return;
             // This is called from the worker thread, so the close is marshalled to the splash
             // screen's own thread.
@@ -291,7 +291,7 @@ namespace Calranex.UnityConnection.DistributionListBuilder
 
             //Update the lists in grid
             if (gridLists.Rows.Count > 0) {
-                lblUsersInGrid.Text = ("Lists in grid: " + gridLists.Rows.Count.ToString().Trim());
+                lblUsersInGrid.Text = "Lists in grid: " + gridLists.Rows.Count.ToString().Trim();
                 buttonNext.Enabled = true;
             } else {
                 lblUsersInGrid.Text = "Lists in grid: 0";
@@ -331,7 +331,7 @@ namespace Calranex.UnityConnection.DistributionListBuilder
             string strFailureLogFileName = "";
             _splashScreen.SplashLabelText = "0 rows...";
 
-            if (!(File.Exists(strCsvPath))) {
+            if (!File.Exists(strCsvPath)) {
                 if (System.Diagnostics.Debugger.IsAttached)
                     System.Diagnostics.Debugger.Break();
                 MessageBox.Show("CSV File not found in AddListsFromCSV on Page3_SelectMultiplePublicLists");
@@ -411,7 +411,7 @@ namespace Calranex.UnityConnection.DistributionListBuilder
                             // differs. For example, rows "a,100,X" then "a,100,X" search once, but
                             // "a,100,X", "b,200,Y", "a,100,X" search three times. The grid still
                             // avoids repeated entries through AddListToGrid.
-                            if (!((strAlias.Equals(previousAlias) & strExtension.Equals(previousExtension))) || !strDisplayName.Equals(previousName)) {
+                            if (!(strAlias.Equals(previousAlias) & strExtension.Equals(previousExtension)) || !strDisplayName.Equals(previousName)) {
                                 Logger.Log("** DB search for alias=" + strAlias + " and extension=" + strExtension);
                                 rowCounter += 1;
 
@@ -497,7 +497,7 @@ namespace Calranex.UnityConnection.DistributionListBuilder
             DataTable dt;
             string searchSql;
             Calranex.Unity.Connection.DbFetchResult result = null;
-            if ((!string.IsNullOrEmpty(strAlias)) & (!string.IsNullOrEmpty(strExtension))) {
+            if (!string.IsNullOrEmpty(strAlias) & !string.IsNullOrEmpty(strExtension)) {
                 // When both alias and extension are given, both must match. The alias is lowered
                 // on each side, so the match ignores case. The extension must match exactly, and
                 // only rows with a partition are returned.
@@ -546,24 +546,21 @@ namespace Calranex.UnityConnection.DistributionListBuilder
         {
             try {
                 // Add the row to the data source if it is not already there
-                UltraDataRow row;
 
                 //Check if it's already in the grid...
-                foreach (UltraDataRow aRow in DataSourceCSV.Rows) {
-                    row = aRow;
-
+                foreach (UltraDataRow existingRow in DataSourceCSV.Rows) {
                     //Match first on Guid, which is best...
-                    if (strObjectId.Length > 0 && row["objectid"].ToString().Equals(strObjectId, StringComparison.OrdinalIgnoreCase)) {
+                    if (strObjectId.Length > 0 && existingRow["objectid"].ToString().Equals(strObjectId, StringComparison.OrdinalIgnoreCase)) {
                         return;
                     }
 
                     //Then, match on fields that can change; an empty alias matches no other row
-                    if (strAlias.Length > 0 && row["alias"].ToString().Equals(strAlias, StringComparison.OrdinalIgnoreCase)) {
+                    if (strAlias.Length > 0 && existingRow["alias"].ToString().Equals(strAlias, StringComparison.OrdinalIgnoreCase)) {
                         return;
                     }
                 }
 
-                row = DataSourceCSV.Rows.Add();
+                UltraDataRow row = DataSourceCSV.Rows.Add();
 
                 row["alias"] = strAlias;
                 row["dtmfaccessid"] = strExtension;
