@@ -713,9 +713,9 @@ namespace Calranex.UnityConnection.DistributionListBuilder
                                 }
 
                                 // This runs on the worker thread and sets a label on the splash form
-                                // directly; the text is "good plus bad of total lines", e.g. "40 of
-                                // 121 rows" for a 120-record file, since GetFileLineCount counts the
-                                // header line too.
+                                // directly; the text is "good plus bad of total records", e.g. "40 of
+                                // 120 rows" for a 120-record file, as GetFileLineCount leaves out the
+                                // header line.
                                 _splashScreen.SplashLabelText = string.Format("{0} of {1} rows", iGoodRows + iBadRows, iTotalRows);
                             }
 

@@ -174,8 +174,8 @@ namespace Calranex.UnityConnection.DistributionListBuilder
             }
             else if (Page1MainForm.Default.radioBulkCreatePrivateLists.Checked)
             {
-                // The bulk imports have no grid, so the line count of the CSV file, header
-                // included, is the bar's range.
+                // The bulk imports have no grid, so the record count of the CSV file, header
+                // left out, is the bar's range.
                 var varFileLineCount = GlobalItems.GetFileLineCount(Page2ChooseList.Default.textCSVFilePath.Text);
                 ProgressBar1.Maximum = varFileLineCount;
                 Logger.Log("Editing private list defintions from CSV: " + Page2ChooseList.Default.textCSVFilePath.Text);
