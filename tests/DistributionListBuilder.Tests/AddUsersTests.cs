@@ -7,7 +7,7 @@ using Xunit;
 namespace DistributionListBuilder.Tests
 {
 	/// <summary>
-	/// Jobs 3, 4 and 5: adding the ticked users to a new public list, an existing public list and a
+	/// Adding the ticked users to a new public list, an existing public list and a
 	/// user's private list
 	/// </summary>
 	public class AddUsersTests

@@ -10,7 +10,7 @@ using Xunit;
 namespace DistributionListBuilder.Tests
 {
 	/// <summary>
-	/// Jobs 6, 7 and 8: the three CSV exports, compared with the stand-in database
+	/// The three CSV exports, compared with the stand-in database
 	/// </summary>
 	public class ExportTests
 	{

@@ -9,7 +9,7 @@ using Xunit;
 namespace DistributionListBuilder.Tests
 {
 	/// <summary>
-	/// Jobs 2 and 12: page 1's buttons, the wizard's frame and page 4's log
+	/// Page 1's buttons, the wizard's frame and page 4's log
 	/// </summary>
 	public class FrameTests
 	{

@@ -9,7 +9,7 @@ using Xunit;
 namespace DistributionListBuilder.Tests
 {
 	/// <summary>
-	/// Jobs 9 and 10: managing public and private lists in bulk from CSV files
+	/// Managing public and private lists in bulk from CSV files
 	/// </summary>
 	public class ImportTests
 	{

@@ -10,7 +10,7 @@ using Xunit;
 namespace DistributionListBuilder.Tests
 {
 	/// <summary>
-	/// Job 11: every source of users on page 3, and its refusals
+	/// Every source of users on page 3, and its refusals
 	/// </summary>
 	public class Page3SourcesTests
 	{

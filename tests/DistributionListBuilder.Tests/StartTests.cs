@@ -6,7 +6,7 @@ using Xunit;
 namespace DistributionListBuilder.Tests
 {
 	/// <summary>
-	/// Job 1: the login form, the server's version and primary location
+	/// The login form, the server's version and primary location
 	/// </summary>
 	public class StartTests
 	{
