@@ -58,6 +58,7 @@ namespace DistributionListBuilder.Tests
 				alias + "," + extension + ",Night Desk,USER,jsmith,",
 				alias + "," + extension + ",Night Desk,contact,,3002",
 				alias + "," + extension + ",Night Desk,USER,nobody,",
+				alias + "," + extension + ",Night Desk,USER,mjones",
 				"salesteam,9002,Sales Team,USER,dmiller,",
 				",9002,Sales Team,USER,,1010",
 				",,Orphans,USER,jsmith,");
@@ -72,9 +73,9 @@ namespace DistributionListBuilder.Tests
 
 			var list = Wizard.Query("SELECT ObjectId, DisplayName, DTMFAccessID FROM vw_distributionlist WHERE Alias=?", alias).Rows[0];
 			Assert.Equal("Night Desk," + extension, list["displayname"] + "," + list["dtmfaccessid"]);
-			Assert.Equal(new[] { "dnguyen", "jsmith" }, Wizard.Column("SELECT Alias FROM vw_distributionlistmember WHERE DistributionListObjectId=?", list["objectid"]));
+			Assert.Equal(new[] { "dnguyen", "jsmith", "mjones" }, Wizard.Column("SELECT Alias FROM vw_distributionlistmember WHERE DistributionListObjectId=?", list["objectid"]));
 			Assert.Contains("pthomas", Wizard.Column("SELECT m.Alias FROM vw_distributionlistmember m JOIN vw_distributionlist l ON l.ObjectId=m.DistributionListObjectId WHERE l.Alias='salesteam'"));
-			Assert.Contains("Bad rows=2, good rows=4", progress);
+			Assert.Contains("Bad rows=2, good rows=5", progress);
 			Assert.Equal(new[] { "a list alias and/or list extension must be provided,,,Orphans,USER,jsmith,", "could not find member by alias or extension," + alias + "," + extension + ",Night Desk,USER,nobody," },
 				Failures(csv, "could not find member"));
 		}

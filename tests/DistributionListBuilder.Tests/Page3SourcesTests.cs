@@ -118,7 +118,7 @@ namespace DistributionListBuilder.Tests
 		[Fact]
 		public void CsvFileAddsKnownUsersAndWritesTheOthersToTheFailuresFile()
 		{
-			string csv = Wizard.NewCsv("users.csv", "ALIAS,EXTENSION", "JSmith,", ",1002", "nosuchuser,", "\"ktaylor\",1008", "\"no, such\",");
+			string csv = Wizard.NewCsv("users.csv", "ALIAS,EXTENSION", "JSmith,", "hlee", ",1002", "nosuchuser,", "\"ktaylor\",1008", "\"no, such\",");
 			Ui.Run(() => page3.comboSubscriberSelectionType.SelectedItem = "Users in this CSV file");
 			Ui.ChooseFile(csv);
 			Wizard.Click(page3.buttonSelect);
@@ -126,9 +126,9 @@ namespace DistributionListBuilder.Tests
 			Ui.TakeMessages();
 			Wizard.Click(page3.buttonAddUsersToGrid);
 
-			Assert.Equal(new[] { "jsmith", "ktaylor", "mjones" }, Grid());
+			Assert.Equal(new[] { "hlee", "jsmith", "ktaylor", "mjones" }, Grid());
 			string failures = Directory.GetFiles(Path.GetDirectoryName(csv), "*PARSING_FAILURES*").Single();
-			Assert.Contains(Ui.TakeMessages(), text => text.Contains("3 good rows") && text.Contains("2 rows") && text.EndsWith(failures));
+			Assert.Contains(Ui.TakeMessages(), text => text.Contains("4 good rows") && text.Contains("2 rows") && text.EndsWith(failures));
 			Assert.Equal(new[] { "ERROR_REASON,ALIAS,EXTENSION", "No match found for user by alias or extension,nosuchuser,",
 				"No match found for user by alias or extension,\"no, such\"," }, File.ReadAllLines(failures));
 		}

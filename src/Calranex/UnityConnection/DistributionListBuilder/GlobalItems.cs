@@ -67,6 +67,9 @@ namespace Calranex.UnityConnection.DistributionListBuilder
 			// which matches the number of progress steps when every row is valid.
 			using (CsvReader csv = new CsvReader(new StreamReader(pFilePath), true))
 			{
+				// Short rows are counted like the readers that parse the file read them, with their
+				// missing fields empty, instead of throwing.
+				csv.MissingFieldAction = MissingFieldAction.ReplaceByEmpty;
 				while (csv.ReadNextRecord())
 				{
 					returnCount += 1;
