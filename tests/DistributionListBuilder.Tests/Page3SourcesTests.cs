@@ -66,7 +66,13 @@ namespace DistributionListBuilder.Tests
 		public void SearchSourcesListTheUsersOfTheChosenObject()
 		{
 			Ui.Run(() => page3.comboSubscriberSelectionType.SelectedItem = "Users in this class of service");
-			Search<FrmSearchForCos>(d => { d.comboSearchAs.SelectedItem = "Contains"; d.textSearchString.Text = "SALES"; d.buttonFind.PerformClick(); }, d => d.gridCOS, d => d.buttonOK);
+			Search<FrmSearchForCos>(d =>
+			{
+				// An exact search for nothing finds only a class of service with an empty name.
+				d.comboSearchAs.SelectedItem = "Is Exactly"; d.textSearchString.Text = ""; d.buttonFind.PerformClick();
+				Assert.Equal(0, d.gridCOS.Rows.Count);
+				d.comboSearchAs.SelectedItem = "Contains"; d.textSearchString.Text = "SALES"; d.buttonFind.PerformClick();
+			}, d => d.gridCOS, d => d.buttonOK);
 			Assert.Equal("Sales Staff COS", Ui.Get(() => page3.textGeneric.Text));
 			Wizard.Click(page3.buttonAddUsersToGrid);
 			Assert.Equal(Wizard.Column("SELECT u.Alias FROM vw_subscriber u JOIN vw_cos c ON c.ObjectId=u.CosObjectId WHERE c.DisplayName='Sales Staff COS'"), Grid());

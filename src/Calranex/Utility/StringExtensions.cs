@@ -21,6 +21,14 @@ namespace Calranex.Utility
 		}
 
 		/// <summary>
+		/// Escapes LIKE's wildcards % and _ so the text matches only itself; null stays null
+		/// </summary>
+		public static string LikeSafe(this string pString)
+		{
+			return pString?.Replace("%", "\\%").Replace("_", "\\_");
+		}
+
+		/// <summary>
 		/// True when the text holds only the digits 0-9 and at least pMinLength of them
 		/// </summary>
 		public static bool IsValidExtension(this string pString, int pMinLength = 1)

@@ -73,7 +73,7 @@ namespace Calranex.UnityConnection.DistributionListBuilder
                     break;
                 case "IS EXACTLY":
                     // LIKE's wildcards are escaped, so an exact search matches only the name typed.
-                    queryString = queryString + "'" + textSearchString.Text.ToLower().Trim().QuerySafe().Replace("%", "\\%").Replace("_", "\\_") + "'";
+                    queryString = queryString + "'" + textSearchString.Text.ToLower().Trim().QuerySafe().LikeSafe() + "'";
                     break;
                 default:
                     if (Debugger.IsAttached) { Debugger.Break(); }

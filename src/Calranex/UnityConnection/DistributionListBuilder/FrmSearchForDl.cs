@@ -122,7 +122,7 @@ namespace Calranex.UnityConnection.DistributionListBuilder
                         break;
                     case "IS EXACTLY":
                         // LIKE's wildcards are escaped, so an exact search matches only the text typed.
-                        strSql = strSql + "'" + textSearchString.Text.ToLower().Trim().QuerySafe().Replace("%", "\\%").Replace("_", "\\_") + "'";
+                        strSql = strSql + "'" + textSearchString.Text.ToLower().Trim().QuerySafe().LikeSafe() + "'";
                         break;
                     default:
                         if (Debugger.IsAttached)
