@@ -111,7 +111,6 @@ namespace IBM.Data.Informix
 
         public override object SyncRoot => _sync;
 
-
         private static IfxParameter Cast(object value)
         {
             if (value is IfxParameter p) return p;
